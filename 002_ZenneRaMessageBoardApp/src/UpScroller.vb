@@ -1,0 +1,48 @@
+Imports System.Drawing.Drawing2D
+
+Partial Public Class UpScroller
+    Inherits Scroller
+
+    ''' <summary>
+    ''' Slides the arrival image up into the viewport, m_ScrollPixels rows per Scroll call. Both
+    ''' bitmaps must be the same size.
+    ''' </summary>
+    Public Sub New(l_Background As Bitmap, l_Arrival As Bitmap, l_ScrollPixels As Integer)
+        MyBase.New(l_Background, l_Arrival)
+
+        If l_ScrollPixels < 0 Then
+            Throw New ArgumentOutOfRangeException()
+        End If
+        If l_Background.Size.Equals(l_Arrival.Size) = False Then
+            Throw New ArgumentException("Bitmaps must be of identical size")
+        End If
+
+        m_ScrollPixels = l_ScrollPixels
+
+        Reset()
+    End Sub
+    ''' <summary>
+    ''' The source and destination heights grow by the same amount, so the strip is drawn
+    ''' unscaled.
+    ''' </summary>
+    Public Overrides Function Scroll() As Boolean
+        m_SourceRect.Height += m_ScrollPixels
+        m_DestRect.Y -= m_ScrollPixels
+        m_DestRect.Height += m_ScrollPixels
+
+        Gfx.DrawImage(SourceImage, m_DestRect, m_SourceRect, GraphicsUnit.Pixel)
+
+        ' True means more steps remain. On completion the state is reset so the next call
+        ' starts over.
+        Dim l_ScrollComplete As Boolean = m_DestRect.Y > 0
+        If l_ScrollComplete = False Then
+            Reset()
+        End If
+        Return l_ScrollComplete
+    End Function
+
+    Private m_ScrollPixels As Integer
+    Private m_SourceRect As Rectangle
+    Private m_DestRect As Rectangle
+
+End Class

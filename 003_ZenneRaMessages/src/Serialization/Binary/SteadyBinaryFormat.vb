@@ -1,0 +1,236 @@
+Imports System.IO
+
+Namespace Serialization.Binary
+    ''' <summary>
+    ''' Encodes and decodes a steady message as the type byte &amp;H0, one byte of font and
+    ''' justification flags, the converted text, then a 0 terminator.
+    ''' </summary>
+    Friend Class SteadyBinaryFormat
+        Inherits BinaryFormat
+
+        Public Const MessageType As Byte = &H0
+
+        Private Const MessageTypeIndex As Integer = 0
+        Private Const FontJustificationIndex As Integer = 1
+        Private Const TextIndex As Integer = 2
+
+        ''' <summary>
+        ''' The type byte, the flags byte and the terminator together make the smallest frame, which
+        ''' holds empty text.
+        ''' </summary>
+        Private Const MinDataLength As Integer = 3
+
+        Public Sub New(ByVal l_Message As SteadyMessage)
+            MyBase.New(l_Message)
+        End Sub
+
+        Public Sub New(ByVal l_Bytes As Byte(), ByVal l_StartIndex As Integer)
+            MyBase.New(l_Bytes, l_StartIndex)
+        End Sub
+
+        Protected Overrides Function GetDisplayData() As List(Of Byte)
+            Dim l_Data As New List(Of Byte)
+            Dim l_Message As SteadyMessage = DirectCast(Me.Message, SteadyMessage)
+
+            'message type
+            l_Data.Add(MessageType)
+
+            Dim l_FontFlags As Byte = Me.GetFontFlags(l_Message.Page.Font)
+            Dim l_JustificationFlags As Byte = Me.GetJustificationFlags(l_Message.Page.Justification)
+            ' The font and justification flags are ORed into one byte and both are read back from
+            ' that same byte, so their bit sets must not overlap.
+            l_Data.Add(l_FontFlags Or l_JustificationFlags)
+
+            Dim l_MessageTextTest As Char() = CType(l_Message.Page.Text, Char())
+            Dim i As Integer = 0
+            ' The array starts with one byte per character. Only « and » grow it, because each of
+            ' them takes two bytes.
+            Dim l_ConvertedMessageTextLite As Byte() = New Byte(l_MessageTextTest.Length - 1) {}
+            For Each l_Character As Char In l_MessageTextTest
+                ' Asc uses the current ANSI code page. The Greek checks sit inside this branch, so
+                ' they take effect only when Asc returns a value below &H7F for those letters.
+                If (Asc(l_Character) < &H7F) Then
+                    l_ConvertedMessageTextLite(i) = Asc(l_Character)
+
+                    If (l_Character = "Σ"c) Then l_ConvertedMessageTextLite(i) = &H1A
+                    If (l_Character = "Ψ"c) Then l_ConvertedMessageTextLite(i) = &H1D
+                    If (l_Character = "Ω"c) Then l_ConvertedMessageTextLite(i) = &H1E
+                    If (l_Character = "Π"c) Then l_ConvertedMessageTextLite(i) = &H19
+                Else
+                    ' Characters at or above &H7F are mapped to the display unit's own single-byte
+                    ' codes.
+                    Select Case l_Character
+                        Case "¯"c
+                            l_ConvertedMessageTextLite(i) = &HFF
+                        Case "±"c
+                            l_ConvertedMessageTextLite(i) = &HA2
+                        Case "Ð"c
+                            l_ConvertedMessageTextLite(i) = &HA6
+                        Case "Þ"c
+                            l_ConvertedMessageTextLite(i) = &HAF
+                        Case "¦"c
+                            l_ConvertedMessageTextLite(i) = &HB8
+                        Case "½"c
+                            l_ConvertedMessageTextLite(i) = &HF5
+                        Case "¼"c
+                            l_ConvertedMessageTextLite(i) = &HF6
+                        Case "×"c
+                            l_ConvertedMessageTextLite(i) = &HF7
+                        Case "€"c
+                            l_ConvertedMessageTextLite(i) = &H14
+                        Case "Ƒ"c
+                            l_ConvertedMessageTextLite(i) = &HE8
+                        Case "Ç"c
+                            l_ConvertedMessageTextLite(i) = &H80
+                        Case "Š"c
+                            l_ConvertedMessageTextLite(i) = &HA3
+                        Case "Ž"c
+                            l_ConvertedMessageTextLite(i) = &HA1
+                        Case "†"c
+                            l_ConvertedMessageTextLite(i) = &H11
+                        Case "‡"c
+                            l_ConvertedMessageTextLite(i) = &HB7
+                        Case "£"c
+                            l_ConvertedMessageTextLite(i) = &HE5
+                        Case "¥"c
+                            l_ConvertedMessageTextLite(i) = &HE6
+                        Case "§"c
+                            l_ConvertedMessageTextLite(i) = &H12
+                        Case "µ"c
+                            l_ConvertedMessageTextLite(i) = &H18
+                        Case "Ø"c
+                            l_ConvertedMessageTextLite(i) = &HEE
+                        Case "¡"c
+                            l_ConvertedMessageTextLite(i) = &HE9
+                        Case "¢"c
+                            l_ConvertedMessageTextLite(i) = &HE4
+                        Case "À"c
+                            l_ConvertedMessageTextLite(i) = &HFC
+                        Case "Á"c
+                            l_ConvertedMessageTextLite(i) = &HFB
+                        Case "Â"c
+                            l_ConvertedMessageTextLite(i) = &H8F
+                        Case "Ã"c
+                            l_ConvertedMessageTextLite(i) = &HEA
+                        Case "Ä"c
+                            l_ConvertedMessageTextLite(i) = &H8E
+                        Case "Å"c
+                            l_ConvertedMessageTextLite(i) = &HFD
+                        Case "È"c
+                            l_ConvertedMessageTextLite(i) = &HB1
+                        Case "É"c
+                            l_ConvertedMessageTextLite(i) = &H90
+                        Case "Ê"c
+                            l_ConvertedMessageTextLite(i) = &HB2
+                        Case "Ë"c
+                            l_ConvertedMessageTextLite(i) = &H91
+                        Case "Ï"c
+                            l_ConvertedMessageTextLite(i) = &H8B
+                        Case "Î"c
+                            l_ConvertedMessageTextLite(i) = &H8C
+                        Case "Í"c
+                            l_ConvertedMessageTextLite(i) = &HE1
+                        Case "Ì"c
+                            l_ConvertedMessageTextLite(i) = &H8D
+                        Case "Ò"c
+                            l_ConvertedMessageTextLite(i) = &HDB
+                        Case "Ó"c
+                            l_ConvertedMessageTextLite(i) = &HDC
+                        Case "Ô"c
+                            l_ConvertedMessageTextLite(i) = &HDD
+                        Case "Õ"c
+                            l_ConvertedMessageTextLite(i) = &HEC
+                        Case "Ö"c
+                            l_ConvertedMessageTextLite(i) = &H99
+                        Case "Ù"c
+                            l_ConvertedMessageTextLite(i) = &H97
+                        Case "Ú"c
+                            l_ConvertedMessageTextLite(i) = &HE3
+                        Case "Û"c
+                            l_ConvertedMessageTextLite(i) = &H96
+                        Case "Ü"c
+                            l_ConvertedMessageTextLite(i) = &H9A
+                        Case "Ý"c
+                            l_ConvertedMessageTextLite(i) = &H87
+                        Case "Ÿ"c
+                            l_ConvertedMessageTextLite(i) = &H98
+                        Case "¿"c
+                            l_ConvertedMessageTextLite(i) = &H9F
+                        Case "Æ"c
+                            l_ConvertedMessageTextLite(i) = &H92
+                        Case "Œ"c
+                            l_ConvertedMessageTextLite(i) = &H93
+                        Case "Ñ"c
+                            l_ConvertedMessageTextLite(i) = &H9C
+                        Case "°"c
+                            l_ConvertedMessageTextLite(i) = &HDF
+                        Case "™"c
+                            l_ConvertedMessageTextLite(i) = &H10
+                        Case "¶"c
+                            l_ConvertedMessageTextLite(i) = &H13
+                        Case "÷"c
+                            l_ConvertedMessageTextLite(i) = &HF8
+                        Case "‹"c
+                            l_ConvertedMessageTextLite(i) = &HE
+                        Case "›"c
+                            l_ConvertedMessageTextLite(i) = &HF
+                        ' « and » are written as the UTF-8 byte pairs C2 AB and C2 BB, which the
+                        ' UTF-8 decode in CreateMessage turns back into the same characters.
+                        Case "«"c
+                            l_ConvertedMessageTextLite(i) = &HC2
+                            ' This grows the array by one byte. The i += 1 here and the one at the
+                            ' end of the loop together step past both bytes. For example, "«A"
+                            ' gives 3 bytes, C2 AB 41, from 2 characters.
+                            ReDim Preserve l_ConvertedMessageTextLite(l_ConvertedMessageTextLite.Length)
+                            i += 1
+                            l_ConvertedMessageTextLite(i) = &HAB
+                        Case "»"c
+                            l_ConvertedMessageTextLite(i) = &HC2
+                            ReDim Preserve l_ConvertedMessageTextLite(l_ConvertedMessageTextLite.Length)
+                            i += 1
+                            l_ConvertedMessageTextLite(i) = &HBB
+                    End Select
+                End If
+                ' i is the output index, which runs one ahead of the character count after each «
+                ' or ».
+                i += 1
+            Next
+
+            l_Data.AddRange(l_ConvertedMessageTextLite)
+
+            'message terminator
+            l_Data.Add(0)
+
+            Return l_Data
+        End Function
+
+        Protected Overrides Function CreateMessage(ByVal l_DisplayDataReader As BinaryReader) As Message
+            If (l_DisplayDataReader.BaseStream.Length < MinDataLength) Then
+                Throw New BinaryFormatException("Not enough display data")
+            End If
+
+            Dim l_Message As New SteadyMessage
+
+            ' Positions are absolute, so the stream must begin at the message type byte.
+            l_DisplayDataReader.BaseStream.Position = MessageTypeIndex
+            If (l_DisplayDataReader.ReadByte <> MessageType) Then
+                Throw New BinaryFormatException("Incorrect message type")
+            End If
+
+            l_DisplayDataReader.BaseStream.Position = FontJustificationIndex
+            Dim l_FontJustificationByte As Byte = l_DisplayDataReader.ReadByte
+            ' Font is set before Text because the page's Text setter checks the length against the
+            ' current font.
+            l_Message.Page.Font = Me.GetFontFromByte(l_FontJustificationByte)
+            l_Message.Page.Justification = Me.GetJustificationFromByte(l_FontJustificationByte)
+
+            l_DisplayDataReader.BaseStream.Position = TextIndex
+            ' The last two bytes of the stream are left out of the text, and the terminator is one
+            ' of them. For example, a 10-byte stream gives 6 text bytes at positions 2 to 7.
+            Dim l_TextLength As Integer = CInt(l_DisplayDataReader.BaseStream.Length - TextIndex - 2)
+            l_Message.Page.Text = System.Text.Encoding.UTF8.GetString(l_DisplayDataReader.ReadBytes(l_TextLength))
+
+            Return l_Message
+        End Function
+    End Class
+End Namespace
