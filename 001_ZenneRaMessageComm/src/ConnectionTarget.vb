@@ -31,6 +31,20 @@ Partial Public Class ConnectionTarget
         m_SignVersion = signVersion
     End Sub
 
+    ''' <summary>
+    ''' A target with no message set loaded: the set name is empty and the set date is MinValue.
+    ''' </summary>
+    Public Sub New(ByVal id As TargetId, ByVal name As String, _
+                   ByVal controlHeadVersion As String, ByVal signVersion As String)
+        m_IsSetLoaded = False
+        m_Id = id
+        m_Name = name
+        m_SetName = String.Empty
+        m_SetDate = DateTime.MinValue
+        m_ControlHeadVersion = controlHeadVersion
+        m_SignVersion = signVersion
+    End Sub
+
     Public ReadOnly Property IsSetLoaded() As Boolean
         Get
             Return m_IsSetLoaded

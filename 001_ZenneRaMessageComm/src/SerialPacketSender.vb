@@ -5,7 +5,7 @@ Public Class SerialPacketSender
     Implements IPacketSender
 
     Public Event PacketSendComplete As EventHandler(Of PacketSentEventArgs) Implements IPacketSender.PacketSendComplete
-    Public Event PacketSendFailed As EventHandler(Of PacketSendFailedEventArgs)
+    Public Event PacketSendFailed As EventHandler(Of PacketSendFailedEventArgs) Implements IPacketSender.PacketSendFailed
     Public Event IoError As EventHandler(Of ErrorEventArgs) Implements IPacketSender.IoError
 
 

@@ -144,10 +144,10 @@ Public Class AdvancedMessagePreview
                  AdvancedPage.DirectionEnum.Right
 
                 Select Case l_Page.ScrollOnSpeed
-                    Case AdvancedPage.ScrollSpeedEnum.Fastest : l_Result = 16
+                    Case AdvancedPage.ScrollSpeedEnum.VeryFast : l_Result = 16
                     Case AdvancedPage.ScrollSpeedEnum.Fast : l_Result = 12
-                    Case AdvancedPage.ScrollSpeedEnum.Medium : l_Result = 8
-                    Case AdvancedPage.ScrollSpeedEnum.Slow : l_Result = 4
+                    Case AdvancedPage.ScrollSpeedEnum.Slow : l_Result = 8
+                    Case AdvancedPage.ScrollSpeedEnum.VerySlow : l_Result = 4
                     Case Else : l_Result = 16
                 End Select
 
@@ -155,21 +155,21 @@ Public Class AdvancedMessagePreview
                  AdvancedPage.DirectionEnum.Down
 
                 Select Case l_Page.ScrollOnSpeed
-                    Case AdvancedPage.ScrollSpeedEnum.Fastest : l_Result = 60
+                    Case AdvancedPage.ScrollSpeedEnum.VeryFast : l_Result = 60
                     Case AdvancedPage.ScrollSpeedEnum.Fast : l_Result = 50
-                    Case AdvancedPage.ScrollSpeedEnum.Medium : l_Result = 40
-                    Case AdvancedPage.ScrollSpeedEnum.Slow : l_Result = 30
+                    Case AdvancedPage.ScrollSpeedEnum.Slow : l_Result = 40
+                    Case AdvancedPage.ScrollSpeedEnum.VerySlow : l_Result = 30
                     Case Else : l_Result = 60
                 End Select
 
-            Case AdvancedPage.DirectionEnum.In, _
-                 AdvancedPage.DirectionEnum.Out
+            Case AdvancedPage.DirectionEnum.InScroll, _
+                 AdvancedPage.DirectionEnum.OutScroll
 
                 Select Case l_Page.ScrollOnSpeed
-                    Case AdvancedPage.ScrollSpeedEnum.Fastest : l_Result = 32
+                    Case AdvancedPage.ScrollSpeedEnum.VeryFast : l_Result = 32
                     Case AdvancedPage.ScrollSpeedEnum.Fast : l_Result = 12
-                    Case AdvancedPage.ScrollSpeedEnum.Medium : l_Result = 8
-                    Case AdvancedPage.ScrollSpeedEnum.Slow : l_Result = 4
+                    Case AdvancedPage.ScrollSpeedEnum.Slow : l_Result = 8
+                    Case AdvancedPage.ScrollSpeedEnum.VerySlow : l_Result = 4
                     Case Else : l_Result = 32
                 End Select
 
@@ -195,11 +195,11 @@ Public Class AdvancedMessagePreview
         Select Case l_Page.ScrollOnDirection
             Case AdvancedPage.DirectionEnum.Down
                 l_Result = New DownScroller(l_Background, l_Text, CInt(l_PreviewText.VerticalResizeRatio))
-            Case AdvancedPage.DirectionEnum.In
+            Case AdvancedPage.DirectionEnum.InScroll
                 l_Result = New InScroller(l_Background, l_Text, CInt(l_PreviewText.HorizontalResizeRatio))
-            Case AdvancedPage.DirectionEnum.Instantaneous
+            Case AdvancedPage.DirectionEnum.None
                 l_Result = New InstantScroller(l_Background, l_Text)
-            Case AdvancedPage.DirectionEnum.Out
+            Case AdvancedPage.DirectionEnum.OutScroll
                 l_Result = New OutScroller(l_Background, l_Text, CInt(l_PreviewText.HorizontalResizeRatio))
             Case AdvancedPage.DirectionEnum.Right
                 l_Result = New RightScroller(l_Background, l_Text, CInt(l_PreviewText.HorizontalResizeRatio))

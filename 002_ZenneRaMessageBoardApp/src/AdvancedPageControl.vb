@@ -143,13 +143,13 @@ Public Class AdvancedPageControl
         Select Case Direction
             Case AdvancedPage.DirectionEnum.Down
                 Return "Down"
-            Case AdvancedPage.DirectionEnum.In
+            Case AdvancedPage.DirectionEnum.InScroll
                 Return "In"
             Case AdvancedPage.DirectionEnum.Left
                 Return "Left"
             Case AdvancedPage.DirectionEnum.None
                 Return "None"
-            Case AdvancedPage.DirectionEnum.Out
+            Case AdvancedPage.DirectionEnum.OutScroll
                 Return "Out"
             Case AdvancedPage.DirectionEnum.Right
                 Return "Right"
@@ -185,13 +185,13 @@ Public Class AdvancedPageControl
             Case "Down"
                 Return AdvancedPage.DirectionEnum.Down
             Case "In"
-                Return AdvancedPage.DirectionEnum.In
+                Return AdvancedPage.DirectionEnum.InScroll
             Case "Left"
                 Return AdvancedPage.DirectionEnum.Left
             Case "None"
                 Return AdvancedPage.DirectionEnum.None
             Case "Out"
-                Return AdvancedPage.DirectionEnum.Out
+                Return AdvancedPage.DirectionEnum.OutScroll
             Case "Right"
                 Return AdvancedPage.DirectionEnum.Right
             Case "Up"

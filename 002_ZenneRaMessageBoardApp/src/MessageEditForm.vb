@@ -15,6 +15,13 @@ Public Class MessageEditForm
     End Property
 
     ''' <summary>
+    ''' Builds the designer's controls; the other constructors run this first.
+    ''' </summary>
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    ''' <summary>
     ''' Constructor for CREATING a new message
     ''' </summary>
     ''' <param name="MsgType">Type of new message to create</param>

@@ -1,5 +1,4 @@
 Imports ZenneRa.Messages
-Imports System.Windows.Forms
 
 Public Class MessageSetListView
     Inherits ListView

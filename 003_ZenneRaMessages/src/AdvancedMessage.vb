@@ -17,6 +17,18 @@ Public Class AdvancedMessage
 
 
     ''' <summary>
+    ''' Creates an advanced message with no pages.
+    ''' </summary>
+    ''' <remarks></remarks>
+    Public Sub New()
+
+        MyBase.New(TypeEnum.Advanced)
+        m_PageList = New AdvancedPageList()
+
+    End Sub
+
+
+    ''' <summary>
     ''' Gets or Sets the list of pages
     ''' </summary>
     ''' <remarks></remarks>

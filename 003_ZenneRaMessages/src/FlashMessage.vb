@@ -54,6 +54,20 @@ Public Class FlashMessage
 
 
     ''' <summary>
+    ''' Creates a flash message with no pages, flashing at the editor's default rate, always on.
+    ''' </summary>
+    ''' <remarks></remarks>
+    Public Sub New()
+
+        MyBase.New(TypeEnum.Flash)
+        m_PageList = New FlashPageList()
+        FlashRate = 100
+        TimeOnPercent = TimeOnMaximum
+
+    End Sub
+
+
+    ''' <summary>
     ''' Gets or sets the list of pages to display in this message.
     ''' </summary>
     ''' <remarks></remarks>

@@ -4,6 +4,11 @@ Public Class ScrollMessage
 
     Private m_Page As ScrollPage
 
+    Public Sub New()
+        MyBase.New(TypeEnum.Scroll)
+        m_Page = New ScrollPage()
+    End Sub
+
     Property Page() As ScrollPage
         Get
             Return m_Page

@@ -6,6 +6,11 @@ Partial Public Class SteadyMessage
 
     Private m_Page As SteadyPage
 
+    Public Sub New()
+        MyBase.New(TypeEnum.Steady)
+        m_Page = New SteadyPage()
+    End Sub
+
     Public Property Page As SteadyPage
         Get
             Return m_Page

@@ -25,6 +25,15 @@ Public Class BinarySerialization
     Private Const SetHeaderLength As Integer = &H47
     'Fields
     Private Shared Epoch As DateTime
+    ''' <summary>
+    ''' The type byte that each BinaryFormat writes first in its record.
+    ''' </summary>
+    Private Enum FormatNumberEnum As Byte
+        Steady = SteadyBinaryFormat.MessageType
+        Scroll = ScrollBinaryFormat.MessageType
+        Flash = FlashBinaryFormat.MessageType
+        Advanced = AdvancedBinaryFormat.MessageType
+    End Enum
 
     'Methods
     Public Shared Function Serialize(ByVal l_Message As Message) As List(Of Byte)
