@@ -1,3 +1,6 @@
+' The forms under test share one display and message queue, so tests run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Builds the message sets that several tests share: one message of each type.
 ''' </summary>
