@@ -116,7 +116,7 @@ Public Class AdvancedPageControl
     End Sub
 
     Private Sub HandleCopyButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles m_CopyButton.Click
-        If m_ListControl IsNot Nothing Then
+        If m_ListControl IsNot Nothing AndAlso IsInputValid() Then
             ' The copy is built from the control's current state, so unsaved edits are copied too.
             Dim NewPage As AdvancedPage = CType(CreatePage.DeepCopy, AdvancedPage)
             Dim NewControl As New AdvancedPageControl(m_ListControl, NewPage)

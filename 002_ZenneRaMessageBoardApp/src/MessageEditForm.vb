@@ -212,12 +212,13 @@ Public Class MessageEditForm
     End Function
 
     ''' <summary>
-    ''' Makes sure a valid message has been entered by checking for errors in the error providers
+    ''' Makes sure a valid message has been entered by running the name and date checks and then
+    ''' checking for errors in the error providers
     ''' </summary>
     ''' <returns>True, if the input was deemed valid; False otherwise</returns>
     Private Function IsInputValid() As Boolean
-        ' This only reads errors already posted by the focus-loss checks. It does not run the name
-        ' or date checks again.
+        CheckMessageNameValid()
+        CheckDateRestrictionValid()
         If m_NameErrorProvider.GetError(m_Name).Equals(String.Empty) = False Then Return False
         If m_DateRestrictErrorProvider.GetError(m_DateRestrictGroupBox).Equals(String.Empty) = False Then Return False
         If Not m_ActiveEditor.IsInputValid Then Return False
@@ -228,20 +229,22 @@ Public Class MessageEditForm
     ''' Checks to see that the message does not conflict with ny existing messages
     ''' </summary>
     Private Sub CheckMessageNameValid()
+        ' Compared as Message.Name will store it: upper-cased, trailing spaces trimmed.
+        Dim l_Name As String = m_Name.Text.ToUpper().TrimEnd(New Char() {" "c})
         ' An empty name is rejected before the uniqueness lookup is made.
-        If m_Name.Text = String.Empty Then
+        If l_Name = String.Empty Then
             m_NameErrorProvider.SetError(m_Name, "A message name is required")
             Return
         End If
 
         If m_EditedMessage Is Nothing Then
             'Creating a new message
-            If m_MessageList.IsMessageNameUnique(m_Name.Text) = False Then
+            If m_MessageList.IsMessageNameUnique(l_Name) = False Then
                 m_NameErrorProvider.SetError(m_Name, "This message name is already in use")
                 Return
             End If
         Else
-            If m_MessageList.IsMessageNameUnique(m_Name.Text, m_EditedMessage.Number) = False Then
+            If m_MessageList.IsMessageNameUnique(l_Name, m_EditedMessage.Number) = False Then
                 m_NameErrorProvider.SetError(m_Name, "This message name is already in use")
                 Return
             End If

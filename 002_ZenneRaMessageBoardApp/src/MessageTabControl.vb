@@ -106,16 +106,16 @@ Public Class MessageTabControl
 
         Dim savedSuccessful As Boolean
 
-        ' A .bin export writes to the chosen path but leaves FilePath unchanged, so later saves
-        ' still go to the message file, or prompt again if there is none.
+        ' A .bin export writes to the chosen path but leaves FilePath and IsDirty unchanged, so
+        ' later saves still go to the message file, or prompt again if there is none.
         If System.IO.Path.GetExtension(filePath).ToLower.Equals(".bin") Then
             savedSuccessful = msgTab.Save(filePath)
         Else
             'Normal save of a .mgs filetype
             msgTab.FilePath = filePath
             savedSuccessful = msgTab.Save()
+            msgTab.IsDirty = Not savedSuccessful
         End If
-        msgTab.IsDirty = Not savedSuccessful
 
         Return savedSuccessful
     End Function

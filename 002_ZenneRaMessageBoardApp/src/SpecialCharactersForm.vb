@@ -8,6 +8,17 @@ Public Class SpecialCharactersForm
     Dim ButtonFont As Font
 
     ''' <summary>
+    ''' Sets the button size and font, then adds every button once.
+    ''' </summary>
+    Public Sub New()
+        InitializeComponent()
+        ButtonSize = New Size(30, 30)
+        ButtonFont = New Font(Me.Font.FontFamily, 12.0!)
+        AddHtmlCodes()
+        AddMathCodes()
+    End Sub
+
+    ''' <summary>
     ''' These codes go through Chr, so the current ANSI code page decides each character. Buttons
     ''' appear in the order listed.
     ''' </summary>

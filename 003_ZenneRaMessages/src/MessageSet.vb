@@ -198,6 +198,7 @@ Public Class MessageSet
                 Item(l_Number) = Nothing
             End If
         End If
+        Return l_Number >= 0
     End Function
 
     ''' <summary>

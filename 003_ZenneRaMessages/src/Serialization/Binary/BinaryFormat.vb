@@ -179,10 +179,10 @@ Friend MustInherit Class BinaryFormat
 
             'Lookup the message number
             l_Reader.BaseStream.Position = MessageNumberIndex
-            ' The number is stored one-based. Values 1 to 511 are accepted and become Number 0 to
-            ' 510 below.
+            ' The number is stored one-based. Values 1 to 512 are accepted and become Number 0 to
+            ' 511 below.
             MessageNumber = l_Reader.ReadUInt16()
-            If MessageNumber < 1 Or MessageNumber > 511 Then
+            If MessageNumber < 1 Or MessageNumber > MessageSet.MaxMessageNumber + 1 Then
                 Throw New BinaryFormatException(String.Format("Invalid message number of {0}", MessageNumber))
             End If
 

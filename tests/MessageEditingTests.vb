@@ -1,0 +1,125 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports ZenneRa.MessageBoardApp
+Imports ZenneRa.Messages.Serialization.Binary
+Imports ZenneRa.Security
+
+Public Class MessageEditingTests
+
+    ''' <summary>
+    ''' Runs l_Answer on the first visible modal form of type T once the modal loop shows it.
+    ''' </summary>
+    Private Shared Sub Answer(Of T As Form)(ByVal l_Answer As Action(Of T))
+        Dim l_Timer As New Timer()
+        l_Timer.Interval = 100
+        AddHandler l_Timer.Tick, Sub()
+                                     Dim l_Form = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible AndAlso f.Modal)
+                                     If l_Form Is Nothing Then Return
+                                     l_Timer.Dispose()
+                                     l_Answer(l_Form)
+                                 End Sub
+        l_Timer.Start()
+    End Sub
+
+    Private Shared Function AllControls(ByVal l_Parent As Control) As IEnumerable(Of Control)
+        Return l_Parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
+    End Function
+
+    <Fact>
+    Public Sub SaveRunsTheNameAndDateChecks()
+        Dim l_Set = CreateSetOfEachType()
+        For Each l_Case In {Tuple.Create("STEADY", False), Tuple.Create("", False), Tuple.Create("NEW", True)}
+            Using l_Form As New MessageEditForm(Messages.Message.TypeEnum.Steady, l_Set)
+                l_Form.Show()
+                l_Form.m_Name.Text = l_Case.Item1
+                l_Form.m_DateRestrictBox.Checked = l_Case.Item2
+                l_Form.m_SaveButton.PerformClick()
+                Assert.True(l_Form.Visible)
+            End Using
+        Next
+        Assert.Equal(4, l_Set.Count())
+    End Sub
+
+    <Fact>
+    Public Sub NameCheckComparesTheNameAsStored()
+        Dim l_Set = CreateSetOfEachType()
+        Using l_Form As New MessageEditForm(l_Set(1), l_Set)
+            l_Form.Show()
+            l_Form.m_Name.Text = "STEADY "
+            l_Form.m_SaveButton.PerformClick()
+            Assert.True(l_Form.Visible)
+            Assert.Equal("SCROLL", l_Set(1).Name)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BinExportLeavesTheNewSetUnsaved()
+        Dim l_Path = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".bin")
+        Using l_Form As New MainForm(EncryptionManager.Primary, New FleetPassword("9876"))
+            l_Form.Show()
+            l_Form.m_NewButton.PerformClick()
+            Answer(Of Form)(Sub(f)
+                                AllControls(f).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = l_Path
+                                AllControls(f).OfType(Of Button)().First(Function(b) b.Text.Contains("Save")).PerformClick()
+                            End Sub)
+            l_Form.m_SaveAsButtonMenu.PerformClick()
+            Assert.True(File.Exists(l_Path))
+            Assert.True(DirectCast(l_Form.m_TabControl.SelectedTab, MessageSetTab).IsDirty)
+        End Using
+        File.Delete(l_Path)
+    End Sub
+
+    <Fact>
+    Public Sub AdvancedPageIsCopiedOnlyWhenValid()
+        Dim l_Set = CreateSetOfEachType()
+        Using l_Form As New MessageEditForm(l_Set(3), l_Set)
+            l_Form.Show()
+            Dim l_List = l_Form.Controls.OfType(Of AdvancedMessageControl)().Single().m_PageList
+            Dim l_Page = DirectCast(l_List.m_ListPanel.Controls(0), AdvancedPageControl)
+            l_Page.m_TimeOn.Value = 9000
+            l_Page.m_CopyButton.PerformClick()
+            Assert.Equal(3, l_List.PageCount())
+            l_Page.m_TimeOn.Value = 2000
+            l_Page.m_CopyButton.PerformClick()
+            Assert.Equal(4, l_List.PageCount())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SpecialCharacterPickerOffersItsButtons()
+        Dim l_Set = CreateSetOfEachType()
+        Using l_Form As New MessageEditForm(l_Set(0), l_Set)
+            l_Form.Show()
+            Dim l_Box = l_Form.Controls.OfType(Of SteadyMessageControl)().Single().m_TextBox
+            Dim l_Counts As New List(Of Integer)
+            For Each l_Pick In {True, False}
+                Answer(Of SpecialCharactersForm)(Sub(f)
+                                                     Dim l_Buttons = f.m_Layout.Controls.OfType(Of Button)().Where(Function(b) b.Width > 0)
+                                                     l_Counts.Add(l_Buttons.Count())
+                                                     Dim l_Button = l_Buttons.FirstOrDefault(Function(b) l_Pick AndAlso b.Text = ChrW(960))
+                                                     If l_Button Is Nothing Then f.DialogResult = DialogResult.Cancel Else l_Button.PerformClick()
+                                                 End Sub)
+                l_Box.m_Button.PerformClick()
+            Next
+            Assert.Equal({62, 62}, l_Counts)
+            Assert.Contains(ChrW(960).ToString(), l_Box.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BinaryFormatReadsBackTheLastMessageNumber()
+        Dim l_Set = CreateSetOfEachType()
+        l_Set(MessageSet.MaxMessageNumber) = l_Set(3)
+        AssertSameSet(l_Set, BinarySerialization.DeserializeSet(BinarySerialization.Serialize(l_Set).ToArray()))
+    End Sub
+
+    <Fact>
+    Public Sub DeleteTellsWhetherItDeleted()
+        Dim l_Set = CreateSetOfEachType()
+        Dim l_Flash = l_Set(2)
+        Assert.True(l_Set.Delete(l_Flash, True))
+        Assert.False(l_Set.Delete(l_Flash, True))
+        Assert.Equal("ADVANCED", l_Set(2).Name)
+    End Sub
+
+End Class
