@@ -76,12 +76,12 @@ Public Module SampleSets
         Next
     End Sub
 
-    Private Function FontsOf(ByVal l_Message As Message) As String
+    Private Function FontsOf(ByVal l_Message As Messages.Message) As String
         Dim l_Pages As IEnumerable(Of MessagePage)
         Select Case l_Message.Type
-            Case Message.TypeEnum.Steady : l_Pages = {DirectCast(l_Message, SteadyMessage).Page}
-            Case Message.TypeEnum.Scroll : l_Pages = {DirectCast(l_Message, ScrollMessage).Page}
-            Case Message.TypeEnum.Flash : l_Pages = DirectCast(l_Message, FlashMessage).PageList
+            Case Messages.Message.TypeEnum.Steady : l_Pages = {DirectCast(l_Message, SteadyMessage).Page}
+            Case Messages.Message.TypeEnum.Scroll : l_Pages = {DirectCast(l_Message, ScrollMessage).Page}
+            Case Messages.Message.TypeEnum.Flash : l_Pages = DirectCast(l_Message, FlashMessage).PageList
             Case Else : l_Pages = DirectCast(l_Message, AdvancedMessage).PageList
         End Select
         Return String.Join(",", l_Pages.Select(Function(p) p.Font.IsBold & "/" & p.Font.IsMirrored))
