@@ -1,29 +1,9 @@
 Imports System.IO
-Imports System.Windows.Forms
 Imports ZenneRa.MessageBoardApp
 Imports ZenneRa.Messages.Serialization.Binary
 Imports ZenneRa.Security
 
 Public Class MessageEditingTests
-
-    ''' <summary>
-    ''' Runs l_Answer on the first visible modal form of type T once the modal loop shows it.
-    ''' </summary>
-    Private Shared Sub Answer(Of T As Form)(ByVal l_Answer As Action(Of T))
-        Dim l_Timer As New Timer()
-        l_Timer.Interval = 100
-        AddHandler l_Timer.Tick, Sub()
-                                     Dim l_Form = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible AndAlso f.Modal)
-                                     If l_Form Is Nothing Then Return
-                                     l_Timer.Dispose()
-                                     l_Answer(l_Form)
-                                 End Sub
-        l_Timer.Start()
-    End Sub
-
-    Private Shared Function AllControls(ByVal l_Parent As Control) As IEnumerable(Of Control)
-        Return l_Parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
-    End Function
 
     <Fact>
     Public Sub SaveRunsTheNameAndDateChecks()
@@ -55,14 +35,9 @@ Public Class MessageEditingTests
     <Fact>
     Public Sub BinExportLeavesTheNewSetUnsaved()
         Dim l_Path = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".bin")
-        Using l_Form As New MainForm(EncryptionManager.Primary, New FleetPassword("9876"))
-            l_Form.Show()
+        Using l_Form = StartMainForm()
             l_Form.m_NewButton.PerformClick()
-            Answer(Of Form)(Sub(f)
-                                AllControls(f).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = l_Path
-                                AllControls(f).OfType(Of Button)().First(Function(b) b.Text.Contains("Save")).PerformClick()
-                            End Sub)
-            l_Form.m_SaveAsButtonMenu.PerformClick()
+            Answer(AddressOf l_Form.m_SaveAsButtonMenu.PerformClick, ChooseFile(l_Path))
             Assert.True(File.Exists(l_Path))
             Assert.True(DirectCast(l_Form.m_TabControl.SelectedTab, MessageSetTab).IsDirty)
         End Using
@@ -93,13 +68,13 @@ Public Class MessageEditingTests
             Dim l_Box = l_Form.Controls.OfType(Of SteadyMessageControl)().Single().m_TextBox
             Dim l_Counts As New List(Of Integer)
             For Each l_Pick In {True, False}
-                Answer(Of SpecialCharactersForm)(Sub(f)
-                                                     Dim l_Buttons = f.m_Layout.Controls.OfType(Of Button)().Where(Function(b) b.Width > 0)
-                                                     l_Counts.Add(l_Buttons.Count())
-                                                     Dim l_Button = l_Buttons.FirstOrDefault(Function(b) l_Pick AndAlso b.Text = ChrW(960))
-                                                     If l_Button Is Nothing Then f.DialogResult = DialogResult.Cancel Else l_Button.PerformClick()
-                                                 End Sub)
-                l_Box.m_Button.PerformClick()
+                Answer(AddressOf l_Box.m_Button.PerformClick,
+                       Sub(f)
+                           Dim l_Buttons = DirectCast(f, SpecialCharactersForm).m_Layout.Controls.OfType(Of Button)().Where(Function(b) b.Width > 0)
+                           l_Counts.Add(l_Buttons.Count())
+                           Dim l_Button = l_Buttons.FirstOrDefault(Function(b) l_Pick AndAlso b.Text = ChrW(960))
+                           If l_Button Is Nothing Then f.DialogResult = DialogResult.Cancel Else l_Button.PerformClick()
+                       End Sub)
             Next
             Assert.Equal({62, 62}, l_Counts)
             Assert.Contains(ChrW(960).ToString(), l_Box.Text)

@@ -1,14 +1,8 @@
-Imports System.IO
-Imports ZenneRa.MessageBoardApp
-Imports ZenneRa.Security
-
 Public Class StartTests
 
     <Fact>
     Public Sub MainFormStartsWithTheShippedFleetFileAndItsImages()
-        Dim l_Fleet As FleetPassword = New Serializer(EncryptionManager.Primary).Deserialize( _
-            Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "fleet"))
-        Using l_Form As New MainForm(EncryptionManager.Primary, l_Fleet)
+        Using l_Form = StartMainForm()
             For Each l_Button In {l_Form.m_NewButton, l_Form.m_OpenButton, l_Form.m_SaveButton, _
                                   l_Form.m_CutButton, l_Form.m_CopyButton, l_Form.m_PasteButton}
                 Assert.NotNull(l_Button.Image)
