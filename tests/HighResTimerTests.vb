@@ -1,4 +1,5 @@
 Imports System.Threading
+Imports System.Windows.Forms
 
 Public Class HighResTimerTests
 
@@ -18,6 +19,26 @@ Public Class HighResTimerTests
             Assert.False(l_Timer.IsRunning)
             Assert.Equal(l_Count, l_Ticks)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub TicksOnTheSynchronizingThreadAndTakesANewPeriodAtOnce()
+        Dim l_Threads As New List(Of Integer)
+        Using l_Control As New Control(), l_Timer As New ZenneRa.HighResTimer.Timer()
+            Dim l_Handle = l_Control.Handle
+            l_Timer.SynchronizingObject = l_Control
+            AddHandler l_Timer.Tick, Sub(s, e) l_Threads.Add(Thread.CurrentThread.ManagedThreadId)
+            l_Timer.Period = 5000
+            l_Timer.Start()
+            l_Timer.Period = 20
+            Dim l_Watch = Stopwatch.StartNew()
+            Do While l_Threads.Count < 3 AndAlso l_Watch.ElapsedMilliseconds < 2000
+                Application.DoEvents()
+                Thread.Sleep(1)
+            Loop
+            l_Timer.Stop()
+        End Using
+        Assert.Equal(Enumerable.Repeat(Thread.CurrentThread.ManagedThreadId, 3), l_Threads)
     End Sub
 
 End Class

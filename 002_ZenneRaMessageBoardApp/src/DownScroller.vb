@@ -41,4 +41,14 @@ Partial Public Class DownScroller
         Return l_ScrollDataRemains
     End Function
 
+
+    ''' <summary>
+    ''' Starts with nothing shown: an empty source at the image's bottom and an empty destination
+    ''' at the top edge.
+    ''' </summary>
+    Private Sub Reset()
+        m_SourceRect = New Rectangle(0, ViewPort.Height, ViewPort.Width, 0)
+        m_DestRect = New Rectangle(0, 0, ViewPort.Width, 0)
+    End Sub
+
 End Class

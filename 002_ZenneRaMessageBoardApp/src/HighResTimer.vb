@@ -5,7 +5,7 @@ Namespace Global.ZenneRa.HighResTimer
 
     ''' <summary>
     ''' A periodic timer for the previews. Each interval is scheduled when the previous one ends,
-    ''' so a Period set while running takes effect from the next interval. When
+    ''' and a Period set while running restarts the current interval with it. When
     ''' SynchronizingObject is set, Tick is raised through it, so handlers run on its thread.
     ''' </summary>
     Public Class Timer
@@ -33,7 +33,10 @@ Namespace Global.ZenneRa.HighResTimer
             End Get
             Set(ByVal value As Integer)
                 If value < 0 Then Throw New ArgumentOutOfRangeException("Period")
-                m_Period = value
+                SyncLock m_Lock
+                    m_Period = value
+                    If m_IsRunning Then m_Timer.Change(Math.Max(m_Period, 1), Timeout.Infinite)
+                End SyncLock
             End Set
         End Property
 

@@ -39,6 +39,14 @@ Partial Public Class InScroller
         End If
         Return l_ScrollComplete
     End Function
+    ''' <summary>
+    ''' Starts with nothing shown: an empty rectangle at each edge.
+    ''' </summary>
+    Private Sub Reset()
+        m_LeftRect = New Rectangle(0, 0, 0, ViewPort.Height)
+        m_RightRect = New Rectangle(ViewPort.Width, 0, 0, ViewPort.Height)
+    End Sub
+
     Private m_ScrollPixels As Integer
     Private m_LeftRect As Rectangle
     Private m_RightRect As Rectangle

@@ -39,6 +39,15 @@ Partial Public Class LeftScroller
         Return l_ScrollComplete
     End Function
 
+    ''' <summary>
+    ''' Starts with nothing shown: an empty destination at the right edge and an empty source at
+    ''' the image's left edge.
+    ''' </summary>
+    Private Sub Reset()
+        m_SourceRect = New Rectangle(0, 0, 0, ViewPort.Height)
+        m_DestRect = New Rectangle(ViewPort.Width, 0, 0, ViewPort.Height)
+    End Sub
+
     Private m_ScrollPixels As Integer
     Private m_SourceRect As Rectangle
     Private m_DestRect As Rectangle

@@ -100,7 +100,6 @@ Partial Class MessageEditForm
         Me.m_PreviewButton.TabIndex = 97
         Me.m_PreviewButton.Text = "Preview Message"
         Me.m_PreviewButton.UseVisualStyleBackColor = True
-        Me.m_PreviewButton.Visible = False
         '
         'Panel1
         '

@@ -19,6 +19,9 @@ Public Class MessageEditForm
     ''' </summary>
     Public Sub New()
         InitializeComponent()
+        ' Six final pixels per LED, 576x42, in amber on black.
+        m_PreviewImageSize = New Size(PreviewImageCreator.BaseImageWidth * 6, PreviewImageCreator.BaseImageHeight * 6)
+        m_PreviewCreator = New PreviewImageCreator(m_PreviewImageSize, Color.Orange, Color.Black)
     End Sub
 
     ''' <summary>
@@ -349,6 +352,13 @@ Public Class MessageEditForm
         Dim preview As MessagePreviewPictureBox = Nothing
         Select Case Msg.Type
             Case ZenneRa.Messages.Message.TypeEnum.Steady
+                preview = New SteadyMessagePreview(DirectCast(Msg, SteadyMessage), m_PreviewCreator)
+            Case ZenneRa.Messages.Message.TypeEnum.Scroll
+                preview = New ScrollMessagePreview(DirectCast(Msg, ScrollMessage), m_PreviewCreator)
+            Case ZenneRa.Messages.Message.TypeEnum.Flash
+                preview = New FlashMessagePreview(DirectCast(Msg, FlashMessage), m_PreviewCreator)
+            Case ZenneRa.Messages.Message.TypeEnum.Advanced
+                preview = New AdvancedMessagePreview(DirectCast(Msg, AdvancedMessage), m_PreviewCreator)
         End Select
 
         'Show the preview

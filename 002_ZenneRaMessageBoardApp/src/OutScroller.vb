@@ -34,6 +34,13 @@ Partial Public Class OutScroller
         End If
         Return l_ScrollComplete
     End Function
+    ''' <summary>
+    ''' Starts with nothing shown: an empty rectangle at the centre.
+    ''' </summary>
+    Private Sub Reset()
+        m_Rectangle = New Rectangle(ViewPort.Width \ 2, 0, 0, ViewPort.Height)
+    End Sub
+
     Private m_ScrollPixels As Integer
     Private m_Rectangle As Rectangle
 End Class

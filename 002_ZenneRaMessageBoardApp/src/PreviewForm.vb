@@ -17,13 +17,9 @@ Partial Public Class PreviewForm
         End If
         m_MessagePreview = l_MessagePreview
         m_MessagePreview.Location = New Point(ImageMargin, ImageMargin)
-        ' The title bar height is the gap between the client area's top in screen coordinates
-        ' and the window's top.
-        Dim l_ClientSizeScreenCoords As Rectangle = Me.RectangleToScreen(Me.ClientRectangle)
-        Dim l_WindowHeaderSize As Integer = l_ClientSizeScreenCoords.Top - Me.Top
-        ' 26 is ImageMargin on both sides. For example, a 576x42 preview with a 30-pixel
-        ' header gives a 602x98 window.
-        Me.Size = New Size(m_MessagePreview.Width + 26, m_MessagePreview.Height + 26 + l_WindowHeaderSize)
+        ' 26 is ImageMargin on both sides. Sizing the client area leaves the title bar to the
+        ' window manager: a 576x42 preview gives a 602x68 client area.
+        Me.ClientSize = New Size(m_MessagePreview.Width + 26, m_MessagePreview.Height + 26)
 
         Me.Controls.Add(m_MessagePreview)
     End Sub

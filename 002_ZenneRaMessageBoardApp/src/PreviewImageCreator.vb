@@ -10,6 +10,19 @@ Imports ZenneRa.Messages.MessagePage
 Public Class PreviewImageCreator
 
     ''' <summary>
+    ''' l_FinalImageSize is a whole multiple of the base size, so the resize ratios are whole
+    ''' numbers: 576x42 is six times 96x7.
+    ''' </summary>
+    Public Sub New(l_FinalImageSize As Size, l_TextColor As Color, l_BackColor As Color)
+        m_FinalImageSize = l_FinalImageSize
+        m_TextColor = l_TextColor
+        m_TextBrush = New SolidBrush(l_TextColor)
+        m_BackColor = l_BackColor
+        m_BaseImageSize = New Size(BaseImageWidth, BaseImageHeight)
+        Reset()
+    End Sub
+
+    ''' <summary>
     ''' Each call makes a new bitmap, so a reference taken earlier from Image keeps the old
     ''' bitmap untouched.
     ''' </summary>
@@ -33,11 +46,12 @@ Public Class PreviewImageCreator
         Dim l_TotalImageWidth As Integer
         Dim l_ImageLeft As Integer
         Dim i As Integer
-        Dim l_TrialImage As New Bitmap(m_BaseImageSize.Width, m_BaseImageSize.Height)
+        ' Each character takes 6 columns, or 12 when bold. The 96-column base fits 16 plain or 8
+        ' bold characters, so longer text widens the trial image, and the final image shows the
+        ' part that fits.
+        Dim l_TrialImage As New Bitmap(Math.Max(m_BaseImageSize.Width, l_Text.Length * If(l_Style.IsBold, 12, 6)), m_BaseImageSize.Height)
 
         For i = 0 To l_Text.Length - 1
-            ' Each character takes 6 columns, or 12 when bold. The 96-column base therefore
-            ' fits 16 plain or 8 bold characters.
             l_RunningX = DrawCharacter(l_TrialImage, l_Text(i), l_RunningX, l_Style)
         Next
         l_TotalImageWidth = l_RunningX
@@ -53,7 +67,7 @@ Public Class PreviewImageCreator
         l_ImageLeft = l_ImageLeft * HorizontalResizeRatio
 
         m_FinalImageGraphics.DrawImage(l_TrialImage, _
-                                       New Rectangle(New Point(l_ImageLeft, 0), m_FinalBitmap.Size), _
+                                       New Rectangle(l_ImageLeft, 0, CInt(l_TrialImage.Width * HorizontalResizeRatio), m_FinalBitmap.Height), _
                                        New Rectangle(New Point(0, 0), l_TrialImage.Size), _
                                        GraphicsUnit.Pixel)
         ' The flip happens after drawing, so it mirrors the whole final image, background

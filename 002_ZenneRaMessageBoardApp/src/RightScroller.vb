@@ -38,6 +38,15 @@ Partial Public Class RightScroller
         Return l_ScrollComplete
     End Function
 
+    ''' <summary>
+    ''' Starts with nothing shown: an empty source at the image's right edge and an empty
+    ''' destination at the left edge.
+    ''' </summary>
+    Private Sub Reset()
+        m_SourceRect = New Rectangle(ViewPort.Width, 0, 0, ViewPort.Height)
+        m_DestRect = New Rectangle(0, 0, 0, ViewPort.Height)
+    End Sub
+
     Private m_ScrollPixels As Integer
     Private m_SourceRect As Rectangle
     Private m_DestRect As Rectangle

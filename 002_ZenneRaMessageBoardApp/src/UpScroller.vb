@@ -41,6 +41,15 @@ Partial Public Class UpScroller
         Return l_ScrollComplete
     End Function
 
+    ''' <summary>
+    ''' Starts with nothing shown: an empty source at the image's top and an empty destination at
+    ''' the bottom edge.
+    ''' </summary>
+    Private Sub Reset()
+        m_SourceRect = New Rectangle(0, 0, ViewPort.Width, 0)
+        m_DestRect = New Rectangle(0, ViewPort.Height, ViewPort.Width, 0)
+    End Sub
+
     Private m_ScrollPixels As Integer
     Private m_SourceRect As Rectangle
     Private m_DestRect As Rectangle
