@@ -91,6 +91,8 @@ Public Class Connection
 
         ' Handlers are attached only after every field they use is assigned.
         AddHandler m_PacketReceiver.PacketReceived, AddressOf Me.HandlePacketReceived
+        AddHandler m_PacketReceiver.IoError, AddressOf Me.HandleIoError
+        AddHandler m_PacketSender.IoError, AddressOf Me.HandleIoError
         AddHandler m_TargetManager.ScanComplete, AddressOf Me.HandleTargetScanComplete
         AddHandler m_TargetManager.RefreshInfoComplete, AddressOf Me.HandleTargetInfoRefreshComplete
         AddHandler m_SetUploadManager.UploadProgress, AddressOf Me.HandleUploadProgress
@@ -337,12 +339,12 @@ Public Class Connection
         RaiseEvent MessageSetUploadFail(sender, e)
     End Sub
 
-    Private Sub HandleIoError(ByVal sender As Object, ByVal cause As IO.IOException)
+    Private Sub HandleIoError(ByVal sender As Object, ByVal e As ErrorEventArgs)
         ' Closing first means a second error after close is not reported again.
         If m_IsClosed Then Exit Sub
 
         Close()
-        RaiseEvent IoError(Me, New ErrorEventArgs(cause))
+        RaiseEvent IoError(Me, New ErrorEventArgs(e.Cause))
     End Sub
 
     ''' <summary>

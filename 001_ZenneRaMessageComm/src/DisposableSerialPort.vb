@@ -26,6 +26,7 @@ Public Class DisposableSerialPort
 
     Public Sub New(ByVal name As String)
         MyBase.New(name)
+        Me.Encoding = ByteEncoding
     End Sub
 
     Public Overloads Sub Open()

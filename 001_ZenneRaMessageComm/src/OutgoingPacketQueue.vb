@@ -186,7 +186,7 @@ Public Class OutgoingPacketQueue
           ' Not an ACK/ERR packet, just log for verbose
           LogVerbose(String.Format("Received packet {0}", e.RxPacket.ToString))
       End Select
-    Catch ex As BinaryFormatException
+    Catch ex As PacketFormatException
       Trace.TraceError("Error parsing received packet {0}: {1}", e.RxPacket.ToString, ex.ToString)
     End Try
 

@@ -32,6 +32,13 @@ Public Class SerialPacketReceiver
         ' to thread-pool threads.
         AddHandler m_SerialPort.DataReceived, AddressOf Me.HandleSerialDataReceived
 
+        ' Mono never raises DataReceived, so there a thread of its own polls the port instead.
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then
+            Dim l_Poller As New Threading.Thread(AddressOf Me.PollSerialPort)
+            l_Poller.IsBackground = True
+            l_Poller.Start()
+        End If
+
     End Sub
 
 #Region " Public Methods "
@@ -106,6 +113,16 @@ Public Class SerialPacketReceiver
 #Region " Private Utility Methods "
 
     ''' <summary>
+    ''' Does what DataReceived would, every few milliseconds, until this receiver is disposed.
+    ''' </summary>
+    Private Sub PollSerialPort()
+        While Not Me.m_IsDisposed
+            Me.HandleSerialDataReceived(Me.m_SerialPort, Nothing)
+            Threading.Thread.Sleep(PollInterval)
+        End While
+    End Sub
+
+    ''' <summary>
     ''' Reads a packet from the serial device
     ''' </summary>
     ''' <returns>A packet if one is available on the serial device, Nothing if not</returns>
@@ -118,8 +135,10 @@ Public Class SerialPacketReceiver
         Dim rxPacket As Packets.ReceivePacket = Nothing
 
         ' ISO-8859-1 maps each character 0-255 to one byte, so the string from ReadExisting turns
-        ' back into the raw bytes unchanged.
-        Me.m_ReadBuffer.AddRange(byteEncoding.GetBytes(Me.m_SerialPort.ReadExisting()))
+        ' back into the raw bytes unchanged. ReadExisting blocks under Mono while nothing is pending.
+        If Me.m_SerialPort.BytesToRead > 0 Then
+            Me.m_ReadBuffer.AddRange(byteEncoding.GetBytes(Me.m_SerialPort.ReadExisting()))
+        End If
 
         SyncLock Me.m_ReadBuffer
 
@@ -155,6 +174,7 @@ Public Class SerialPacketReceiver
     Private ReadOnly m_ReadBuffer As List(Of Byte)
     Private m_IsDisposed As Boolean
     Private Shared byteEncoding As Text.Encoding = Text.Encoding.GetEncoding("iso-8859-1")
+    Private Const PollInterval As Integer = 5
 
 #End Region
 

@@ -11,7 +11,7 @@ Public Class TargetInfoRxPacket
     Public Sub New(ByVal rxPacket As MessageComm.Packets.ReceivePacket)
         MyBase.New(rxPacket)
 
-        ' Fixed 77-byte layout: id 0-3, name 4-14, set flag 25, set name 26-46, set date 47-54,
+        ' Fixed 77-byte layout: id 0-3, name 4-24, set flag 25, set name 26-46, set date 47-54,
         ' control head version 55-65, sign version 66-76.
         If (Me.PayloadReader.BaseStream.Length <> TargetInfoRxPacket.PayloadLength) Then
             Throw New PacketParameterInvalidException( _
@@ -47,8 +47,8 @@ Public Class TargetInfoRxPacket
 #Region " Private Methods "
     Private Function ParseTargetFromPayload() As ConnectionTarget
 
-        ' Every field seeks to an absolute offset, so bytes 15-24 are skipped and no read depends
-        ' on where the previous one stopped.
+        ' Every field seeks to an absolute offset, so no read depends on where the previous one
+        ' stopped.
         Dim r As BinaryReader = Me.PayloadReader
 
         ' Read the complete ID
@@ -57,7 +57,7 @@ Public Class TargetInfoRxPacket
 
         ' Lead the name
         r.BaseStream.Position = 4
-        Dim name As String = Text.Encoding.ASCII.GetString(r.ReadBytes(11))
+        Dim name As String = Text.Encoding.ASCII.GetString(r.ReadBytes(SetLoadedIndex - NameIndex))
         ' Null padding becomes spaces rather than being trimmed, so short names come back with
         ' trailing spaces.
         name = name.Replace(Chr(0), " "c)
