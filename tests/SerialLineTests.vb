@@ -1,3 +1,4 @@
+Imports System.Collections.Concurrent
 Imports System.IO
 Imports System.Threading
 Imports ZenneRa.MessageComm
@@ -34,25 +35,15 @@ Public Class SerialLineTests
             Dim l_Connection = Connect(l_Line)
             Scan(l_Connection)
             Dim l_Set = CreateSetOfEachType()
-            Dim l_Uploaded As New List(Of String), l_Failure As CommandResult.ResultEnum?, l_Done As New AutoResetEvent(False)
-            AddHandler l_Connection.MessageSetUploadFail, Sub(s, e)
-                                                              l_Failure = e.ErrorCode
-                                                              l_Done.Set()
-                                                          End Sub
-            AddHandler l_Connection.MessageSetUploadProgress, Sub(s, e)
-                                                                  SyncLock l_Uploaded
-                                                                      l_Uploaded.Add(e.MessageUploaded.Name)
-                                                                  End SyncLock
-                                                                  If e.IsUploadComplete Then l_Done.Set()
-                                                              End Sub
+            Dim l_Uploaded As New ConcurrentQueue(Of String), l_Ends As New BlockingCollection(Of String)
+            AddHandler l_Connection.MessageSetUploadFail, Sub(s, e) l_Ends.Add(e.ErrorCode.ToString())
+            AddHandler l_Connection.MessageSetUploadProgress, Sub(s, e) l_Uploaded.Enqueue(e.MessageUploaded.Name)
+            AddHandler l_Connection.MessageSetUploadProgress, Sub(s, e) If e.IsUploadComplete Then l_Ends.Add("Complete")
+            Dim l_End As String = Nothing
             l_Connection.SendMessageSet(l_Set, l_Connection.TargetList(1))
-            Assert.True(l_Done.WaitOne(10000))
-            Assert.Equal(CommandResult.ResultEnum.InvalidFleetPassword, l_Failure)
-
-            l_Failure = Nothing
+            Assert.True(l_Ends.TryTake(l_End, 10000) AndAlso l_End = "InvalidFleetPassword", l_End)
             l_Connection.SendMessageSet(l_Set, l_Connection.TargetList(0))
-            Assert.True(l_Done.WaitOne(10000))
-            Assert.Null(l_Failure)
+            Assert.True(l_Ends.TryTake(l_End, 10000) AndAlso l_End = "Complete", l_End)
             Assert.Equal(l_Set.ToSparseList().Select(Function(m) m.Name).OrderBy(Function(n) n), l_Uploaded.OrderBy(Function(n) n))
             Scan(l_Connection)
             Assert.Equal({"SAMPLE SET", ""}, l_Connection.TargetList.Select(Function(t) t.SetName.TrimEnd()))
@@ -76,12 +67,8 @@ Public Class SerialLineTests
         Using l_Line As New PtyLine(), l_Port As New DisposableSerialPort(l_Line.Near)
             l_Port.Open()
             Dim l_Receiver As New SerialPacketReceiver(l_Port)
-            Dim l_Ids As New List(Of Byte)
-            AddHandler l_Receiver.PacketReceived, Sub(s, e)
-                                                      SyncLock l_Ids
-                                                          l_Ids.Add(e.RxPacket.PacketId)
-                                                      End SyncLock
-                                                  End Sub
+            Dim l_Ids As New ConcurrentQueue(Of Byte)
+            AddHandler l_Receiver.PacketReceived, Sub(s, e) l_Ids.Enqueue(e.RxPacket.PacketId)
             Dim l_First = New StartScanTxPacket().ToBytes()
             l_Line.Write(l_First.Take(4).ToArray())
             Thread.Sleep(200)
