@@ -7,9 +7,7 @@ Imports ZenneRa.Security
 
 ''' <summary>
 ''' 001's serial stack on a socat pseudo-terminal pair, against the stand-in boards or raw frames.
-''' Its waits hold a pool thread for seconds, so it runs alone, after the other tests.
 ''' </summary>
-<Collection("Serial line")>
 Public Class SerialLineTests
 
     <Fact>
@@ -153,10 +151,6 @@ Public Class SerialLineTests
         End While
     End Sub
 
-End Class
-
-<CollectionDefinition("Serial line", DisableParallelization:=True)>
-Public Class SerialLineCollection
 End Class
 
 ''' <summary>
