@@ -154,7 +154,7 @@ Public Class ProgramJobTests
     End Sub
 
     <Fact>
-    Public Sub ClosingADirtyTabAsksToSave()
+    Public Sub ClosingATabAsksToSaveAndLeavesTheNextTabShown()
         Dim l_Path = Path.Combine(NewTempFolder(), "closed.mgs")
         Using l_Form = StartMainForm()
             l_Form.m_NewButton.PerformClick()
@@ -166,6 +166,21 @@ Public Class ProgramJobTests
             l_Form.m_NewButton.PerformClick()
             Answer(AddressOf l_Form.m_CloseButtonMenu.PerformClick, Reply(DialogResult.No))
             Assert.Equal(0, l_Form.m_TabControl.TabCount)
+
+            ' Closing the selected first of two tabs shows the other one's page at once.
+            Dim l_First = NewTabWithSampleSet(l_Form), l_Second = NewTabWithSampleSet(l_Form)
+            l_Form.m_TabControl.SelectedTab = l_First
+            Answer(AddressOf l_Form.m_CloseButtonMenu.PerformClick, Reply(DialogResult.No))
+            Assert.Same(l_Second, l_Form.m_TabControl.SelectedTab)
+            Assert.True(l_Second.Visible)
+            Assert.True(l_Form.m_SaveButton.Enabled And l_Form.m_CloseButtonMenu.Enabled)
+            ' Closing the last tab while its list has the focus leaves the empty window.
+            l_Second.ListView.Items(0).Selected = True
+            l_Second.ListView.Select()
+            Assert.Same(l_Second.ListView, l_Form.ActiveControl)
+            Answer(AddressOf l_Form.m_CloseButtonMenu.PerformClick, Reply(DialogResult.No))
+            Assert.Equal(0, l_Form.m_TabControl.TabCount)
+            Assert.True(l_Form.Visible)
         End Using
     End Sub
 

@@ -238,7 +238,7 @@ Public Partial Class MainForm
             If Me.m_TabControl.CheckSafeToClose(SelectedTab, True) Then
                 ' Removing the page raises ControlRemoved, which unhooks the list handler and
                 ' updates the buttons.
-                Me.m_TabControl.TabPages.Remove(SelectedTab)
+                Me.m_TabControl.CloseTab(SelectedTab)
             End If
         End If
     End Sub
@@ -266,7 +266,8 @@ Public Partial Class MainForm
 
     '' Handles the case in which a tab is removed.
     Private Sub HandleTabRemoved(ByVal sender As Object, ByVal e As ControlEventArgs) Handles m_TabControl.ControlRemoved
-        Dim b As Boolean = (Me.m_TabControl.TabCount - 1) > 0
+        ' Any page but the removed one, which Mono has already taken out of TabPages here.
+        Dim b As Boolean = Me.m_TabControl.TabPages.Cast(Of TabPage)().Any(Function(l_Page) l_Page IsNot e.Control)
         Me.m_SaveButton.Enabled = b
         Me.m_SaveButtonMenu.Enabled = b
         Me.m_SaveAsButtonMenu.Enabled = b

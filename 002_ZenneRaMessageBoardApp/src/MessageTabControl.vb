@@ -127,18 +127,16 @@ Public Class MessageTabControl
     ''' <remarks></remarks>
     Public Sub CloseTab(ByVal tab As TabPage)
         If Object.ReferenceEquals(SelectedTab, tab) Then
-            Dim newIndex As Integer = TabPages.IndexOf(tab)
-            TabPages.Remove(tab)
-            ' After removal the old index points at the right neighbour; if the last tab was
-            ' closed, select the new last one. Closing the only tab gives -1, leaving no
-            ' selection.
+            ' Select the right neighbour before the removal, so its page is shown and the focus
+            ' leaves the closing page; if the last tab is closing, select the one before it.
+            ' Closing the only tab gives -1, leaving no selection.
+            Dim newIndex As Integer = TabPages.IndexOf(tab) + 1
             If newIndex >= TabPages.Count Then
-                newIndex = TabPages.Count - 1
+                newIndex -= 2
             End If
             SelectedIndex = newIndex
-        Else
-            TabPages.Remove(tab)
         End If
+        TabPages.Remove(tab)
     End Sub
     ''' <summary>
     ''' Search through the tab pages for the one that was clicked.  If the middle button
