@@ -50,6 +50,10 @@ Public Module FormDriver
         Assert.Equal(l_Steps.Length, l_Count)
     End Sub
 
+    Public Function NewTempFolder() As String
+        Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+    End Function
+
     Public Function Reply(ByVal l_Result As DialogResult) As Action(Of Form)
         Return Sub(f) f.DialogResult = l_Result
     End Function

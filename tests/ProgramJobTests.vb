@@ -214,10 +214,6 @@ Public Class ProgramJobTests
         Return l_Tab.ListView.Items.Cast(Of ListViewItem)().Select(Function(i) i.SubItems(1).Text).ToArray()
     End Function
 
-    Private Shared Function NewTempFolder() As String
-        Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
-    End Function
-
     Private Shared Sub ChooseType(ByVal l_Choice As NewMessageForm, ByVal l_Type As Messages.Message.TypeEnum)
         Dim l_Radios = {l_Choice.m_SteadyRadio, l_Choice.m_ScrollRadio, l_Choice.m_FlashRadio, l_Choice.m_AdvancedRadio}
         l_Radios(l_Type).Checked = True

@@ -21,7 +21,7 @@ Public Class StartTests
     <Fact>
     Public Sub ProgramLogsItsStartUnderTheDefaultLogPath()
         Dim l_Bin = AppDomain.CurrentDomain.BaseDirectory
-        Dim l_Folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+        Dim l_Folder = NewTempFolder()
         File.Copy(Path.Combine(l_Bin, "fleet"), Path.Combine(l_Folder, "fleet"))
         Dim l_Log = Path.Combine(l_Folder, "C:\Messages\Logs\CreationAppLog.txt"), l_Text = String.Empty
         Using l_Program = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(l_Bin, "ZenneRaMessageBoardApp.exe") & """") _
