@@ -97,7 +97,9 @@ namespace ZenneRa.Security
                 using (CryptoStream cs = new CryptoStream(ms, Decryptor, CryptoStreamMode.Read))
                 {
                     byte[] temp = new byte[cipherText.Length];
-                    int plainTextLength = cs.Read(temp, 0, temp.Length);
+                    int plainTextLength = 0, read;
+                    while ((read = cs.Read(temp, plainTextLength, temp.Length - plainTextLength)) > 0)
+                        plainTextLength += read;
 
                     if (plainTextLength == temp.Length)
                     {

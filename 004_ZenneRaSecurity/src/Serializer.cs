@@ -1,5 +1,9 @@
 using System;
+using System.Collections.Generic;
+using System.Collections.ObjectModel;
 using System.IO;
+using System.Linq;
+using System.Runtime.Serialization;
 using System.Security.Cryptography;
 
 namespace ZenneRa.Security
@@ -14,11 +18,13 @@ namespace ZenneRa.Security
         public Serializer()
         {
             formatter = new System.Runtime.Serialization.Formatters.Binary.BinaryFormatter();
+            formatter.Binder = new OwnTypesBinder();
             encryption = null;
         }
         public Serializer(IEncryptionMethod encryption)
         {
             formatter = new System.Runtime.Serialization.Formatters.Binary.BinaryFormatter();
+            formatter.Binder = new OwnTypesBinder();
             this.encryption = encryption;
         }
 
@@ -66,6 +72,30 @@ namespace ZenneRa.Security
             {
                 return Deserialize(fs);
             }
+        }
+    }
+
+    // Lets a stream name only the program's own types and the lists that hold them, so that
+    // reading a file builds no other type.
+    sealed class OwnTypesBinder : SerializationBinder
+    {
+        public override Type BindToType(string assemblyName, string typeName)
+        {
+            Type type = Type.GetType(typeName + ", " + assemblyName, true);
+            if (!IsOwn(type))
+                throw new SerializationException("The stream names a type that is not allowed: " + type);
+            return type;
+        }
+
+        static bool IsOwn(Type type)
+        {
+            if (type.Assembly.GetName().Name.StartsWith("ZenneRa"))
+                return true;
+            if (!type.IsGenericType)
+                return false;
+            Type definition = type.GetGenericTypeDefinition();
+            return (definition == typeof(List<>) || definition.DeclaringType == typeof(ObservableCollection<>))
+                && type.GetGenericArguments().All(IsOwn);
         }
     }
 }
