@@ -78,6 +78,17 @@ Public Class SerialLineTests
     End Sub
 
     <Fact>
+    Public Sub ParserKeepsTheFrameBehindACutOffOne()
+        Dim l_Cut = New StartScanTxPacket().ToBytes()
+        Dim l_Buffer As New List(Of Byte)(l_Cut.Take(l_Cut.Length - 1))
+        l_Buffer.AddRange(New GetTargetListTxPacket().ToBytes())
+        Assert.ThrowsAny(Of PacketFormatException)(Function() PacketParser.Parse(l_Buffer))
+        Dim l_Next = PacketParser.Parse(l_Buffer)
+        Assert.NotNull(l_Next)
+        Assert.Equal(GetTargetListTxPacket.Id, l_Next.PacketId)
+    End Sub
+
+    <Fact>
     Public Sub LostLineClosesTheConnectionWithAnIoError()
         Using l_Line As New PtyLine()
             Dim l_Connection = Connect(l_Line)

@@ -68,10 +68,10 @@ Namespace Packets
             declaredPacketLength = length0 Or length1
 
             ' If the declared packet length represents a packet that is too long then
-            '   just return the current buffer and count
+            '   just take the bytes before the next delimiter
             If packetEndIndex > 0 AndAlso _
                declaredPacketLength > packetEndIndex Then
-                declaredPacketLength = packetEndIndex + 1
+                declaredPacketLength = packetEndIndex
             End If
 
             ' if buffer does not contain enough bytes to make up a packet then
