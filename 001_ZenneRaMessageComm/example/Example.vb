@@ -70,7 +70,10 @@ Module Example
                 Return 1
             End If
             Console.WriteLine("Uploading set ""{0}"" ({1} messages) to board {2}", l_Set.Name, l_Set.ToSparseList().Count, l_Board.Id)
-            l_Connection.SendMessageSet(l_Set, l_Board)
+            If Not l_Connection.SendMessageSet(l_Set, l_Board) Then
+                Console.WriteLine("Upload not started")
+                Return 1
+            End If
             m_StepDone.WaitOne()
         End If
 

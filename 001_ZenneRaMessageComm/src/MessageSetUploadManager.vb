@@ -45,7 +45,8 @@ Public Class MessageSetUploadManager
   ''' <param name="msgSet">MessageSet to upload.</param>
   ''' <param name="target">ConnectionTarget to upload to.</param>
   ''' <returns>True if operation started successfully, false if this object is still busy
-  ''' with a previous Upload operation when this method is called.</returns>
+  ''' with a previous Upload operation when this method is called, or if the set has no
+  ''' messages.</returns>
   ''' <remarks>Caller should populate the timestamp field of all messages prior to calling
   ''' this method if desired.</remarks>
   Public Function StartUpload(msgSet As MessageSet, target As ConnectionTarget) As Boolean
@@ -57,16 +58,21 @@ Public Class MessageSetUploadManager
 
       m_MessageSet = msgSet
       m_Target = target
-      ' An empty list makes IsDone true at once. The select packet still goes out, but its
-      ' completion is then ignored, and no progress or success is ever reported.
+      ' An empty list makes IsDone true at once, so no progress or success would ever be
+      ' reported. Such a set is not started, and no packet goes out.
       m_SparseMessageList = msgSet.ToSparseList()
       m_SetIndex = 0
+      If IsDone Then
+        StopUpload()
+        Return False
+      End If
     End SyncLock
 
-    Trace.TraceInformation("Started upload of message set ({0}) to {1}", m_MessageSet.ToString, m_Target.ToString)
+    ' The arguments, not the fields, which another thread may already have cleared.
+    Trace.TraceInformation("Started upload of message set ({0}) to {1}", msgSet.ToString, target.ToString)
 
     ' Sent outside the lock. Its completion (id &H3 in HandlePacketSent) starts the first message.
-    m_Connection.SendPacket(New SelectTargetTxPacket(m_Target))
+    m_Connection.SendPacket(New SelectTargetTxPacket(target))
     Return True
   End Function
 
@@ -191,18 +197,25 @@ Public Class MessageSetUploadManager
   ''' Called to visit and send the next message in our MessageSet.
   ''' </summary>
   Private Sub HandleMessageSent()
-    ' This must run before MoveToNextPacket. After the last item, IsDone is true and StopUpload
-    ' clears the list, so the args could no longer be built.
-    Dim progressArgs As MessageUploadedEventArgs = GetProgressEventArgs()  ' Pre-get the event args
-    MoveToNextPacket()                                                   ' Increments m_SetIndex
+    Dim progressArgs As MessageUploadedEventArgs
+    Dim isUploadDone As Boolean
+    SyncLock m_WorkLock
+      ' This must run before MoveToNextPacket. After the last item, IsDone is true and StopUpload
+      ' clears the list, so the args could no longer be built.
+      progressArgs = GetProgressEventArgs()                                ' Pre-get the event args
+      ' Nothing means another thread stopped the upload after HandlePacketSent checked IsDone.
+      If progressArgs Is Nothing Then Return
+      isUploadDone = MoveToNextPacket()                                    ' Increments m_SetIndex
 
-    If IsDone Then
-      ' We're done with this MessageSet. Success.
-      Trace.TraceInformation("Upload successful for message set ({0}) to {1}", m_MessageSet.ToString, m_Target.ToString)
-      StopUpload()
-    Else  ' More to do..
-      UploadNextMessage()
-    End If
+      If isUploadDone Then
+        ' We're done with this MessageSet. Success.
+        Trace.TraceInformation("Upload successful for message set ({0}) to {1}", m_MessageSet.ToString, m_Target.ToString)
+        StopUpload()
+      End If
+    End SyncLock
+
+    ' More to do.. (sent outside the lock, as UploadNextMessage checks IsDone under it again)
+    If Not isUploadDone Then UploadNextMessage()
 
     ' Raised after the next send is queued. On the last item it is raised after StopUpload, so
     ' MsgSet and Target are Nothing by then, and listeners must read the target from the args.
