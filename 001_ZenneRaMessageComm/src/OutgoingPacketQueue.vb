@@ -85,6 +85,7 @@ Public Class OutgoingPacketQueue
     RemoveHandler m_PacketSender.PacketSendComplete, AddressOf Me.HandlePacketSendComplete
     RemoveHandler m_PacketSender.PacketSendFailed, AddressOf Me.HandlePacketSendError
     RemoveHandler m_PacketSender.IoError, AddressOf Me.HandleIoError
+    m_Timer.Dispose()
   End Sub
 
 
@@ -259,16 +260,16 @@ Public Class OutgoingPacketQueue
           Trace.TraceError("Final timeout expired for packet {0}", m_Queue.Peek.ToString.ToString)
           m_RetryCount = 0
           txPacket = RemoveTopPacket()
+          ' Sent under the lock, as the other handlers do, so a packet enqueued meanwhile is not
+          ' sent twice. The retry count was already reset for the new head.
+          SendTopPacket()
         End If
       End If
     End SyncLock
 
-    ' Fire a PacketSendFailed event if we had to give up on re-tries, then start a new send
+    ' Fire a PacketSendFailed event if we had to give up on re-tries
     If txPacket IsNot Nothing Then
       ThreadPool.QueueUserWorkItem(AddressOf RaisePacketSendError, New PacketSendFailedEventArgs(txPacket, CommandResult.ResultEnum.TimedOut))
-      ' Called outside the lock because SendTopPacket takes it itself. The retry count was already
-      ' reset for the new head.
-      SendTopPacket()
     End If
   End Sub
 
