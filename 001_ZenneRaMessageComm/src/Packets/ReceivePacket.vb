@@ -121,9 +121,15 @@ Namespace Packets
                         '   the data in case the encryption algorithm will want to 
                         '   pad the data and store it within the larger array
                         Dim decryptedBuffer As Byte() = New Byte((payloadBytes.Length)) {}
-                        ' The count from this single Read becomes the payload length, so later
-                        ' length checks apply to the decrypted size.
-                        Dim actualDataLength As Integer = stream.Read(decryptedBuffer, 0, decryptedBuffer.Length)
+                        ' Read until the stream ends, as one Read may return only part of the
+                        ' data. The total becomes the payload length, so later length checks
+                        ' apply to the decrypted size.
+                        Dim actualDataLength As Integer = 0
+                        Dim readCount As Integer
+                        Do
+                            readCount = stream.Read(decryptedBuffer, actualDataLength, decryptedBuffer.Length - actualDataLength)
+                            actualDataLength += readCount
+                        Loop While readCount > 0
 
                         If (actualDataLength = decryptedBuffer.Length) Then
 
