@@ -133,23 +133,27 @@ Public Class SerialPacketReceiver
     Private Function ReadPacket() As Packets.ReceivePacket
 
         Dim rxPacket As Packets.ReceivePacket = Nothing
-
-        ' ISO-8859-1 maps each character 0-255 to one byte, so the string from ReadExisting turns
-        ' back into the raw bytes unchanged. ReadExisting blocks under Mono while nothing is pending.
-        If Me.m_SerialPort.BytesToRead > 0 Then
-            Me.m_ReadBuffer.AddRange(byteEncoding.GetBytes(Me.m_SerialPort.ReadExisting()))
-        End If
+        Dim bufferCount As Integer
 
         SyncLock Me.m_ReadBuffer
 
-            Try
-                rxPacket = Packets.PacketParser.Parse(Me.m_ReadBuffer)
-            Catch ex As PacketFormatException
-                ' The parser has already removed the bad frame from the buffer, so it is not seen
-                ' again. The loop still ends here, and frames behind it wait for the next
-                ' DataReceived.
-                Trace.TraceError("Received packet not well formed: {0}", ex.Message)
-            End Try
+            ' ISO-8859-1 maps each character 0-255 to one byte, so the string from ReadExisting turns
+            ' back into the raw bytes unchanged. ReadExisting blocks under Mono while nothing is pending.
+            ' Read under the lock, so a second DataReceived cannot add while this one parses.
+            If Me.m_SerialPort.BytesToRead > 0 Then
+                Me.m_ReadBuffer.AddRange(byteEncoding.GetBytes(Me.m_SerialPort.ReadExisting()))
+            End If
+
+            Do
+                bufferCount = Me.m_ReadBuffer.Count
+                Try
+                    rxPacket = Packets.PacketParser.Parse(Me.m_ReadBuffer)
+                Catch ex As PacketFormatException
+                    ' The parser has already removed the bad frame from the buffer, so it is not
+                    ' seen again, and parsing goes on with the frames behind it.
+                    Trace.TraceError("Received packet not well formed: {0}", ex.Message)
+                End Try
+            Loop While rxPacket Is Nothing AndAlso Me.m_ReadBuffer.Count < bufferCount
         End SyncLock
 
         Return rxPacket
