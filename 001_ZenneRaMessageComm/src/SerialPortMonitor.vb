@@ -17,8 +17,9 @@ Public Class SerialPortMonitor
         Public Sub New(ByVal name As String,
                        ByVal systemInfo As String)
             m_Name = name
-            ' systemInfo must not be Nothing. For example, "abc&def" is stored as "ABC+DEF".
-            m_SystemInfo = systemInfo.ToUpper().Replace("&", "+")
+            ' Nothing (a port with no Plug and Play id) is stored as "". For example, "abc&def" is
+            ' stored as "ABC+DEF".
+            m_SystemInfo = If(systemInfo, "").ToUpper().Replace("&", "+")
         End Sub
 
         Public ReadOnly Property Name As String
