@@ -125,6 +125,15 @@ Public Class DisposableSerialPort
         Return str
     End Function
 
+    ''' <summary>
+    ''' Close and Dispose both end here, so the log is flushed and let go whenever the port closes,
+    ''' and a later Open can open it again.
+    ''' </summary>
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso m_LogStream IsNot Nothing Then m_LogStream.Close()
+        MyBase.Dispose(disposing)
+    End Sub
+
     Private disposedValue As Boolean = False        ' To detect redundant calls
 
 #Region " IDisposable Support "
