@@ -154,6 +154,28 @@ Public Class ProgramJobTests
     End Sub
 
     <Fact>
+    Public Sub PasteWithoutRoomForEveryMessageLeavesBothSets()
+        Using l_Form = StartMainForm()
+            Dim l_First = NewTabWithSampleSet(l_Form)
+            l_Form.m_NewButton.PerformClick()
+            Dim l_Second = SelectedTab(l_Form)
+            For i = 0 To 509
+                l_Second.MsgSet.Add(New SteadyMessage() With {.Name = "M" & i, .Number = i})
+            Next
+
+            l_Form.m_TabControl.SelectedTab = l_First
+            For i = 0 To 2
+                l_First.ListView.Items(i).Selected = True
+            Next
+            l_Form.m_CutButton.PerformClick()
+            l_Form.m_TabControl.SelectedTab = l_Second
+            Answer(AddressOf l_Form.m_PasteButton.PerformClick, Reply(DialogResult.OK))
+            Assert.Equal(510, l_Second.MsgSet.Count())
+            Assert.Equal(4, l_First.MsgSet.Count())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ClosingATabAsksToSaveAndLeavesTheNextTabShown()
         Dim l_Path = Path.Combine(NewTempFolder(), "closed.mgs")
         Using l_Form = StartMainForm()

@@ -61,8 +61,8 @@ Public Class MessageClipboard
         If Me.CanPaste = False Then
             Throw New InvalidOperationException("Cannot paste because source list is empty")
         End If
-        ' Only the target's current count is checked: 512 messages block the paste, 511 allow it.
-        If TargetTab.MsgSet.Count > 511 Then
+        ' The target needs room for every message pasted: 510 messages take two more, not three.
+        If TargetTab.MsgSet.Count + m_SourceMessageList.Count > 512 Then
             MessageBox.Show("Unable to paste because this message file does not have enough room.", _
                             "Paste Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
