@@ -100,6 +100,17 @@ Public Class ProgramJobTests
     End Sub
 
     <Fact>
+    Public Sub ListShowsOnlyTheRowsOfTheSetGivenLast()
+        Using l_List As New MessageSetListView()
+            l_List.MsgSet = CreateSetOfEachType()
+            Dim l_Other As New MessageSet()
+            l_Other.Add(New SteadyMessage() With {.Name = "OTHER"})
+            l_List.MsgSet = l_Other
+            Assert.Equal({"OTHER"}, l_List.Items.Cast(Of ListViewItem)().Select(Function(i) i.SubItems(1).Text))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ExportedBinHoldsEncryptedPacketsOfTheSet()
         Dim l_Path = Path.Combine(NewTempFolder(), "board.bin")
         Using l_Form = StartMainForm()

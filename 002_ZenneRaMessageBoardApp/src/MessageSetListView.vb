@@ -22,6 +22,8 @@ Public Class MessageSetListView
             If value Is Nothing Then
                 Me.Items.Clear()
             Else
+                ' Clears the rows of an earlier set, so the list shows only this one.
+                Me.Items.Clear()
                 For Each i As Message In value
                     Me.Items.Add(New MessageSetViewItem(i))
                 Next
