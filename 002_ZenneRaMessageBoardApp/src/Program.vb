@@ -117,11 +117,11 @@ Module Program
 
     ''' <summary>
     ''' Copies the default .mgs sets only when Federal.mgs is absent. The check and the copy
-    ''' target use C:\Messages, not the configured SavePath.
+    ''' target use the configured SavePath.
     ''' </summary>
     Private Sub InitializeMessageSet()
-        If Not File.Exists("C:\Messages\Federal.mgs") Then
-            Dim DefaultMessagePath As String = "C:\Messages"
+        If Not File.Exists(Path.Combine(m_SavePath, "Federal.mgs")) Then
+            Dim DefaultMessagePath As String = m_SavePath
             Try
                 ' The x86 Program Files folder exists only on 64-bit Windows, and it decides
                 ' which install folder is searched.
@@ -138,11 +138,11 @@ Module Program
                     ' Drops the folder and its separator. For a 50-character folder path, the
                     ' name starts at index 51.
                     Dim FileName As String = FileStr.Substring(m_SourcePath.Length + 1)
-                    ' Overwrite is True, so files of the same name are replaced. Only a
-                    ' missing source folder is tolerated here.
+                    ' Overwrite is True, so files of the same name are replaced. A missing
+                    ' source folder or a failed copy ends the copying, and the start goes on.
                     File.Copy(Path.Combine(m_SourcePath, FileName), Path.Combine(DefaultMessagePath, FileName), True)
                 Next
-            Catch e As DirectoryNotFoundException
+            Catch e As Exception
                 Console.WriteLine(e.Message)
             End Try
         End If
