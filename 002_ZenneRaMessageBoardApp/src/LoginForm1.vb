@@ -3,12 +3,15 @@ Imports System.Threading
 Public Class LoginForm1
 
     ''' <summary>
-    ''' Tells the ShowDialog caller that the login succeeded.
+    ''' Tells the ShowDialog caller that the login succeeded. The expected user name and password
+    ''' are the appSettings keys LoginUserName and LoginPassword, by default operator and CHANGE_ME.
     ''' </summary>
     Private Sub HandleLoginButtonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles m_LoginButton.Click
+        Dim l_UserName As String = If(Configuration.ConfigurationManager.AppSettings("LoginUserName"), "operator")
+        Dim l_Password As String = If(Configuration.ConfigurationManager.AppSettings("LoginPassword"), "CHANGE_ME")
 
-        If (m_UsernameText.Text.Equals("operator") And _
-              m_PasswordText.Text.Equals("CHANGE_ME")) Then
+        If (m_UsernameText.Text.Equals(l_UserName) And _
+              m_PasswordText.Text.Equals(l_Password)) Then
             Me.DialogResult = Windows.Forms.DialogResult.OK
             Me.Close()
         Else
