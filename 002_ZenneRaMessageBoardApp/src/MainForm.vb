@@ -163,7 +163,7 @@ Public Partial Class MainForm
         Else
             'Otherwise just start in the same saved directory that
             'our current tab is in.
-            Me.m_OpenDialog.InitialDirectory = SelectedTab.FilePath
+            Me.m_OpenDialog.InitialDirectory = Path.GetDirectoryName(SelectedTab.FilePath)
         End If
         ' Always default to blank file name.
         Me.m_OpenDialog.FileName = String.Empty
@@ -209,7 +209,7 @@ Public Partial Class MainForm
             ' Create a new tab with loaded message set.
             Dim newTab As New MessageSetTab(loadedSet, Me.m_EncryptionMethod, Me.m_FleetPassword)
 
-            ' Later Open dialogs start from this value while this tab is selected.
+            ' Later Open dialogs start in this file's folder while this tab is selected.
             newTab.FilePath = m_OpenDialog.FileName
 
             Me.m_TabControl.AddTab(newTab)

@@ -93,7 +93,7 @@ Public Class MessageTabControl
         If msgTab Is Nothing Then
             Return False
         ElseIf forceSaveDialog Or msgTab.FilePath Is Nothing Then
-            m_SaveDialog.InitialDirectory = msgTab.FilePath
+            m_SaveDialog.InitialDirectory = System.IO.Path.GetDirectoryName(msgTab.FilePath)
             m_SaveDialog.FileName = String.Empty
             Dim results As DialogResult = m_SaveDialog.ShowDialog(Me)
 

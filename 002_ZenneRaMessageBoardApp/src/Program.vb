@@ -95,7 +95,7 @@ Module Program
         Catch ex As Exception
             ' Trace listeners are not set up yet, so this failure is written only to the
             ' console.
-            Console.WriteLine("ERROR: Failed to create initial directory.\n{0}", ex.ToString())
+            Console.WriteLine("ERROR: Failed to create initial directory." & vbNewLine & "{0}", ex.ToString())
         End Try
     End Sub
     ''' <summary>

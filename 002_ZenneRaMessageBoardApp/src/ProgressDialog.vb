@@ -1,13 +1,17 @@
 Public Class ProgressDialog
 
     ''' <summary>
-    ''' Every close request is cancelled and the form only hidden, so the same instance can be shown
-    ''' again.
+    ''' A close by the user or by a call to Close is cancelled and the form only hidden, so the same
+    ''' instance can be shown again. Other closes, such as the application's exit or a shutdown,
+    ''' go through.
     ''' </summary>
     Protected Overrides Sub OnFormClosing(ByVal e As System.Windows.Forms.FormClosingEventArgs)
         'HACK: Only close this window from within the code.  Just hide it instead when the user tries to close it.
-        e.Cancel = True
-        Me.Hide()
+        If e.CloseReason = CloseReason.UserClosing Then
+            e.Cancel = True
+            Me.Hide()
+        End If
+        MyBase.OnFormClosing(e)
     End Sub
 
     Public ReadOnly Property ProgressBar() As ProgressBar
