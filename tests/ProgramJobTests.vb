@@ -100,6 +100,17 @@ Public Class ProgramJobTests
     End Sub
 
     <Fact>
+    Public Sub ListShowsOnlyTheRowsOfTheSetGivenLast()
+        Using l_List As New MessageSetListView()
+            l_List.MsgSet = CreateSetOfEachType()
+            Dim l_Other As New MessageSet()
+            l_Other.Add(New SteadyMessage() With {.Name = "OTHER"})
+            l_List.MsgSet = l_Other
+            Assert.Equal({"OTHER"}, l_List.Items.Cast(Of ListViewItem)().Select(Function(i) i.SubItems(1).Text))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ExportedBinHoldsEncryptedPacketsOfTheSet()
         Dim l_Path = Path.Combine(NewTempFolder(), "board.bin")
         Using l_Form = StartMainForm()
@@ -150,6 +161,28 @@ Public Class ProgramJobTests
             l_Form.m_PasteMenuItem.PerformClick()
             Assert.Equal({"STEADY", "SCROLL", "FLASH", "ADVANCED"}, ListNames(l_Second))
             Assert.Equal(3, l_First.MsgSet.Count())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PasteWithoutRoomForEveryMessageLeavesBothSets()
+        Using l_Form = StartMainForm()
+            Dim l_First = NewTabWithSampleSet(l_Form)
+            l_Form.m_NewButton.PerformClick()
+            Dim l_Second = SelectedTab(l_Form)
+            For i = 0 To 509
+                l_Second.MsgSet.Add(New SteadyMessage() With {.Name = "M" & i, .Number = i})
+            Next
+
+            l_Form.m_TabControl.SelectedTab = l_First
+            For i = 0 To 2
+                l_First.ListView.Items(i).Selected = True
+            Next
+            l_Form.m_CutButton.PerformClick()
+            l_Form.m_TabControl.SelectedTab = l_Second
+            Answer(AddressOf l_Form.m_PasteButton.PerformClick, Reply(DialogResult.OK))
+            Assert.Equal(510, l_Second.MsgSet.Count())
+            Assert.Equal(4, l_First.MsgSet.Count())
         End Using
     End Sub
 
