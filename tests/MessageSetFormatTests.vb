@@ -12,6 +12,22 @@ Public Class MessageSetFormatTests
     End Sub
 
     <Fact>
+    Public Sub BinaryFormatKeepsSpecialCharactersAndAccentedNames()
+        ' Characters of the board's table read back as written, one outside it as "?", and an
+        ' accented name keeps the records after it in place.
+        Dim l_Sets = {CreateSetOfEachType(), CreateSetOfEachType()}
+        For i = 0 To 1
+            Dim l_Text = "£Σ«Ç" & {"é", "?"}(i) & "B"
+            DirectCast(l_Sets(i)(0), SteadyMessage).Page.Text = l_Text
+            DirectCast(l_Sets(i)(1), ScrollMessage).Page.Text = l_Text
+            DirectCast(l_Sets(i)(2), FlashMessage).PageList(0).Text = l_Text
+            DirectCast(l_Sets(i)(3), AdvancedMessage).PageList(0).Text = l_Text
+            l_Sets(i)(1).Name = "CAFÉ"
+        Next
+        AssertSameSet(l_Sets(1), BinarySerialization.DeserializeSet(BinarySerialization.Serialize(l_Sets(0)).ToArray()))
+    End Sub
+
+    <Fact>
     Public Sub EncryptedSerializerKeepsTheSet()
         Dim l_Set = CreateSetOfEachType()
         Dim l_Serializer As New Serializer(EncryptionManager.Primary)

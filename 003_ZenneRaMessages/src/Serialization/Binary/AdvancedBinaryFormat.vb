@@ -103,8 +103,8 @@ Friend Class AdvancedBinaryFormat
                     If l_Char = "Ω" Then l_TextBytes(l_TextIndex) = CByte(&H1E)
                     If l_Char = "Π" Then l_TextBytes(l_TextIndex) = CByte(&H19)
                 Else
-                    ' A character that no case matches leaves its byte at 0, the array's initial
-                    ' value.
+                    ' A character that no case matches is written as "?", as Asc gives for one
+                    ' outside the code page, since a 0 would end the page there.
                     Select Case l_Char
                         Case "¯"c : l_TextBytes(l_TextIndex) = CByte(&HFF)
                         Case "±"c : l_TextBytes(l_TextIndex) = CByte(&HA2)
@@ -176,6 +176,7 @@ Friend Class AdvancedBinaryFormat
                             ReDim Preserve l_TextBytes(0 To l_TextBytes.Length)
                             l_TextIndex += 1
                             l_TextBytes(l_TextIndex) = CByte(&HBB)
+                        Case Else : l_TextBytes(l_TextIndex) = CByte(Asc("?"c))
                     End Select
                 End If
                 l_TextIndex += 1
@@ -228,7 +229,7 @@ Friend Class AdvancedBinaryFormat
 
             ' Text starts at offset 4. The length leaves out the terminating 0 that each chunk
             ' includes.
-            l_Page.Text = System.Text.Encoding.UTF8.GetString( _
+            l_Page.Text = GetTextFromBytes( _
              l_PageBytes, _
              TextPageOffsetIndex, _
              l_PageBytes.Length - TextPageOffsetIndex - 1)

@@ -50,6 +50,20 @@ Friend MustInherit Class BinaryFormat
     ''' byte, e.g. bold and centered gives &amp;H80 Or 1 Or 4 = &amp;H85.
     ''' </summary>
     Private Const FontIndicatorBit As Integer = &H80
+    ''' <summary>
+    ''' The characters that the subclasses write as the display unit's own codes, and those codes in
+    ''' the same order, for reading the text back.
+    ''' </summary>
+    Private Const SpecialCharacters As String = "¯±ÐÞ¦½¼×€ƑÇŠŽ†‡£¥§µØ¡¢ÀÁÂÃÄÅÈÉÊËÏÎÍÌÒÓÔÕÖÙÚÛÜÝŸ¿ÆŒÑ°™¶÷‹›ΣΨΩΠ"
+    Private Shared ReadOnly SpecialCodes() As Byte = {&HFF, &HA2, &HA6, &HAF, &HB8, &HF5, &HF6, &HF7, &H14, &HE8, _
+        &H80, &HA3, &HA1, &H11, &HB7, &HE5, &HE6, &H12, &H18, &HEE, &HE9, &HE4, &HFC, &HFB, &H8F, &HEA, &H8E, _
+        &HFD, &HB1, &H90, &HB2, &H91, &H8B, &H8C, &HE1, &H8D, &HDB, &HDC, &HDD, &HEC, &H99, &H97, &HE3, &H96, _
+        &H9A, &H87, &H98, &H9F, &H92, &H93, &H9C, &HDF, &H10, &H13, &HF8, &HE, &HF, &H1A, &H1D, &H1E, &H19}
+    ''' <summary>
+    ''' One byte per character, so a name of at most 20 characters fills the 20-byte field exactly.
+    ''' A character outside ISO-8859-1 is written as "?".
+    ''' </summary>
+    Private Shared ReadOnly NameEncoding As System.Text.Encoding = System.Text.Encoding.GetEncoding("ISO-8859-1")
     'Fields
     Private m_Message As Message
     Private m_BinaryFormat As List(Of Byte)
@@ -142,8 +156,30 @@ Friend MustInherit Class BinaryFormat
             Return MessagePage.JustificationEnum.Left
         End If
     End Function
+    ''' <summary>
+    ''' Reads text as the subclasses write it: a code of SpecialCodes gives its character, the pairs
+    ''' &amp;HC2 &amp;HAB and &amp;HC2 &amp;HBB give « and », and any other byte the character of that value.
+    ''' </summary>
+    Protected Shared Function GetTextFromBytes(ByVal l_Bytes() As Byte, ByVal l_Index As Integer, ByVal l_Count As Integer) As String
+        Dim l_Text As New System.Text.StringBuilder
+        Dim l_End As Integer = l_Index + l_Count
+        While l_Index < l_End
+            Dim l_Code As Integer = Array.IndexOf(SpecialCodes, l_Bytes(l_Index))
+            If l_Bytes(l_Index) = &HC2 AndAlso l_Index + 1 < l_End AndAlso _
+             (l_Bytes(l_Index + 1) = &HAB OrElse l_Bytes(l_Index + 1) = &HBB) Then
+                l_Index += 1
+                l_Text.Append(ChrW(l_Bytes(l_Index)))
+            ElseIf l_Code >= 0 Then
+                l_Text.Append(SpecialCharacters(l_Code))
+            Else
+                l_Text.Append(ChrW(l_Bytes(l_Index)))
+            End If
+            l_Index += 1
+        End While
+        Return l_Text.ToString()
+    End Function
     Private Function GetMessage(ByVal l_Bytes() As Byte, ByVal l_StartIndex As Integer) As Message
-        If l_Bytes.Length < MinMessageLength Then
+        If l_Bytes.Length - l_StartIndex < MinMessageLength Then
             Throw New Serialization.Binary.BinaryFormatException("Not enough bytes")
         End If
 
@@ -192,14 +228,14 @@ Friend MustInherit Class BinaryFormat
             l_Reader.BaseStream.Position = TimeRestrictEndIndex
             TimeRestrictEnd = l_Reader.ReadUInt64
             l_Reader.BaseStream.Position = MessageNameIndex
-            MessageName = System.Text.Encoding.UTF8.GetString(l_Reader.ReadBytes(MessageNameLength))
+            MessageName = NameEncoding.GetString(l_Reader.ReadBytes(MessageNameLength))
             ' Undoes the space padding added by GetBytes, so trailing spaces in a name do not
             ' survive.
             MessageName = MessageName.TrimEnd(" "c)
 
             'Get the display data
             Dim DisplayDataStartIndex As Integer = l_StartIndex + DisplayDataIndex
-            If DisplayDataStartIndex + DisplayDataLength > l_Bytes.Length Then
+            If DisplayDataLength < 0 OrElse DisplayDataStartIndex + DisplayDataLength > l_Bytes.Length Then
                 Throw New BinaryFormatException("Invalid display data length")
             End If
             Dim DisplayReader As New IO.BinaryReader(New IO.MemoryStream(l_Bytes, DisplayDataStartIndex, DisplayDataLength))
@@ -249,10 +285,10 @@ Friend MustInherit Class BinaryFormat
         ByteList.AddRange(System.BitConverter.GetBytes(TimeEnd))
         'Message Name(20 bytes)
         NameString = l_Message.Name
-        ' PadRight pads to 20 characters and never truncates. The 20-byte layout therefore holds
-        ' only for names of at most 20 characters that each encode to one byte.
+        ' PadRight pads to 20 characters and never truncates. A name has at most 20 characters,
+        ' each written as one byte, so the name takes exactly 20 bytes.
         NameString = NameString.PadRight(MessageNameLength)
-        Dim NameBytes() As Byte = System.Text.Encoding.UTF8.GetBytes(NameString)
+        Dim NameBytes() As Byte = NameEncoding.GetBytes(NameString)
         ByteList.AddRange(NameBytes)
         MessageDataLength += NameBytes.Count
         ByteList.Add(NullByte)

@@ -74,8 +74,8 @@ Friend Class FlashBinaryFormat
                         PageBytes(l_NumBytes) = 25
                     End If
                 Else
-                    ' A character not listed here leaves its slot at 0. That is the value that
-                    ' ends a page, so the reader splits the page at that point.
+                    ' A character not listed here is written as "?", as Asc gives for one outside
+                    ' the code page, since a 0 would end the page there.
                     Select Case l_Character
                         Case "¯"
                             'Macron
@@ -322,6 +322,8 @@ Friend Class FlashBinaryFormat
                             l_NumBytes = l_NumBytes + 1
                             PageBytes(l_NumBytes) = 187
                             Exit Select
+                        Case Else
+                            PageBytes(l_NumBytes) = Asc("?")
                     End Select
                 End If
                 l_NumBytes = l_NumBytes + 1
@@ -358,9 +360,9 @@ Friend Class FlashBinaryFormat
             Dim page As New FlashPage
             page.Font = GetFontFromByte(PageData(0))
             page.Justification = GetJustificationFromByte(PageData(0))
-            ' Skips the flag byte and drops the terminator before decoding the rest as UTF-8. For
-            ' example, bytes &H80, "H", "I", 0 give GetString(data, 1, 2) = "HI".
-            page.Text = System.Text.Encoding.UTF8.GetString(PageData, MinPageLength - 1, PageData.Length - MinPageLength)
+            ' Skips the flag byte and drops the terminator before decoding the rest. For example,
+            ' bytes &H80, "H", "I", 0 give GetTextFromBytes(data, 1, 2) = "HI".
+            page.Text = GetTextFromBytes(PageData, MinPageLength - 1, PageData.Length - MinPageLength)
             newMsg.PageList.Add(page)
         Next
         Return newMsg

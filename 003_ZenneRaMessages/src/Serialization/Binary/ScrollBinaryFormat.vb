@@ -169,8 +169,8 @@ Namespace Serialization.Binary
                             l_ConvertedMessageTextLite(i) = &HE
                         Case "›"c
                             l_ConvertedMessageTextLite(i) = &HF
-                        ' These are the UTF-8 pairs C2 AB and C2 BB, so the UTF-8 decode on read
-                        ' gives back the same character.
+                        ' These are the UTF-8 pairs C2 AB and C2 BB, which GetTextFromBytes on read
+                        ' turns back into the same character.
                         Case "«"c
                             l_ConvertedMessageTextLite(i) = &HC2
                             ' This adds one byte, and the extra i += 1 moves past the first of the
@@ -183,6 +183,10 @@ Namespace Serialization.Binary
                             ReDim Preserve l_ConvertedMessageTextLite(l_ConvertedMessageTextLite.Length)
                             i += 1
                             l_ConvertedMessageTextLite(i) = &HBB
+                        ' Any other character is written as "?", as Asc gives for one outside the
+                        ' code page, since a 0 would end the text there.
+                        Case Else
+                            l_ConvertedMessageTextLite(i) = Asc("?"c)
                     End Select
                 End If
                 ' i advances per output byte, not per character.
@@ -218,7 +222,7 @@ Namespace Serialization.Binary
             ' The last two bytes of the stream, including the terminator, are excluded. For
             ' example, a 9-byte stream gives 5 text bytes at positions 2 to 6.
             Dim l_TextLength As Integer = CInt(l_DisplayDataReader.BaseStream.Length - TextIndex - 2)
-            l_Message.Page.Text = System.Text.Encoding.UTF8.GetString(l_DisplayDataReader.ReadBytes(l_TextLength))
+            l_Message.Page.Text = GetTextFromBytes(l_DisplayDataReader.ReadBytes(l_TextLength), 0, l_TextLength)
 
             Return l_Message
         End Function

@@ -174,8 +174,8 @@ Namespace Serialization.Binary
                             l_ConvertedMessageTextLite(i) = &HE
                         Case "›"c
                             l_ConvertedMessageTextLite(i) = &HF
-                        ' « and » are written as the UTF-8 byte pairs C2 AB and C2 BB, which the
-                        ' UTF-8 decode in CreateMessage turns back into the same characters.
+                        ' « and » are written as the UTF-8 byte pairs C2 AB and C2 BB, which
+                        ' GetTextFromBytes in CreateMessage turns back into the same characters.
                         Case "«"c
                             l_ConvertedMessageTextLite(i) = &HC2
                             ' This grows the array by one byte. The i += 1 here and the one at the
@@ -189,6 +189,10 @@ Namespace Serialization.Binary
                             ReDim Preserve l_ConvertedMessageTextLite(l_ConvertedMessageTextLite.Length)
                             i += 1
                             l_ConvertedMessageTextLite(i) = &HBB
+                        ' Any other character is written as "?", as Asc gives for one outside the
+                        ' code page, since a 0 would end the text there.
+                        Case Else
+                            l_ConvertedMessageTextLite(i) = Asc("?"c)
                     End Select
                 End If
                 ' i is the output index, which runs one ahead of the character count after each «
@@ -228,7 +232,7 @@ Namespace Serialization.Binary
             ' The last two bytes of the stream are left out of the text, and the terminator is one
             ' of them. For example, a 10-byte stream gives 6 text bytes at positions 2 to 7.
             Dim l_TextLength As Integer = CInt(l_DisplayDataReader.BaseStream.Length - TextIndex - 2)
-            l_Message.Page.Text = System.Text.Encoding.UTF8.GetString(l_DisplayDataReader.ReadBytes(l_TextLength))
+            l_Message.Page.Text = GetTextFromBytes(l_DisplayDataReader.ReadBytes(l_TextLength), 0, l_TextLength)
 
             Return l_Message
         End Function
