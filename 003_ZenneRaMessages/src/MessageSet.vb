@@ -123,6 +123,8 @@ Public Class MessageSet
                     Throw New MessageNameNotUniqueException(value.Name)
                 End If
 
+                ' A different message in this slot is replaced and leaves the set.
+                If m_MessageLookup.Item(Number) IsNot Nothing Then m_MessageLookup.Item(Number).Owner = Nothing
                 value.Owner = Me
                 m_MessageLookup.Item(Number) = value
                 value.Number = Number
