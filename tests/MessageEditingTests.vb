@@ -61,6 +61,26 @@ Public Class MessageEditingTests
     End Sub
 
     <Fact>
+    Public Sub DraggedPageDropsWhereTheIndicatorShows()
+        Dim l_Set = CreateSetOfEachType()
+        Using l_Form As New MessageEditForm(l_Set(3), l_Set)
+            l_Form.Show()
+            Dim l_List = l_Form.Controls.OfType(Of AdvancedMessageControl)().Single().m_PageList
+            Dim l_Panel = l_List.m_ListPanel
+            Dim l_Target = l_Panel.Controls(1)
+            l_List.DraggedControl = l_Panel.Controls(0)
+            ' Over page 1's upper half the indicator goes before it, over its lower half after it.
+            For Each l_Case In {Tuple.Create(0.25, 1), Tuple.Create(0.75, 2)}
+                Cursor.Position = l_Panel.PointToScreen(New Point(l_Target.Left + 5, l_Target.Top + CInt(l_Target.Height * l_Case.Item1)))
+                Raise(l_Target, "OnDragOver")
+                Assert.Equal(l_Case.Item2, l_Panel.Controls.Cast(Of Control)().ToList().FindIndex(Function(c) TypeOf c Is Panel))
+            Next
+            Raise(l_Target, "OnDragDrop")
+            Assert.Equal({"PAGE 1", "PAGE 0", "PAGE 2"}, l_List.CreatePageList().Select(Function(p) p.Text))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SpecialCharacterPickerOffersItsButtons()
         Dim l_Set = CreateSetOfEachType()
         Using l_Form As New MessageEditForm(l_Set(0), l_Set)
@@ -95,6 +115,14 @@ Public Class MessageEditingTests
         Assert.True(l_Set.Delete(l_Flash, True))
         Assert.False(l_Set.Delete(l_Flash, True))
         Assert.Equal("ADVANCED", l_Set(2).Name)
+    End Sub
+
+    ''' <summary>
+    ''' Raises a drag event on l_Control through its protected On method, as a drag over it does.
+    ''' </summary>
+    Private Shared Sub Raise(ByVal l_Control As Control, ByVal l_Method As String)
+        GetType(Control).GetMethod(l_Method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke( _
+            l_Control, {New DragEventArgs(Nothing, 0, 0, 0, DragDropEffects.Move, DragDropEffects.Move)})
     End Sub
 
 End Class

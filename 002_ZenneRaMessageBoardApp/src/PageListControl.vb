@@ -124,10 +124,13 @@ Public Class PageListControl
         ' Over a gap between children nothing is found and the indicator stays where it was.
         Dim UnderCsr As Control = m_ListPanel.GetChildAtPoint(MousePos)
         If Not UnderCsr Is Nothing Then
-            If MousePos.Y > UnderCsr.DisplayRectangle.Height / 2 Then
-                MoveDropIndicator(FindIndexOf(UnderCsr) + 1)
+            ' The indicator counts in the indices, so a child after it moves back one place.
+            Dim UnderIndex As Integer = FindIndexOf(UnderCsr)
+            If m_DropIndicatorIndex >= 0 And m_DropIndicatorIndex < UnderIndex Then UnderIndex -= 1
+            If MousePos.Y > UnderCsr.Top + UnderCsr.DisplayRectangle.Height / 2 Then
+                MoveDropIndicator(UnderIndex + 1)
             Else
-                MoveDropIndicator(FindIndexOf(UnderCsr) - 1)
+                MoveDropIndicator(UnderIndex)
             End If
         End If
     End Sub
@@ -162,8 +165,9 @@ Public Class PageListControl
         Dim MousePos As Point = m_ListPanel.PointToClient(Cursor.Position)
         DraggedControl = m_ListPanel.GetChildAtPoint(MousePos)
         ' The string payload is never read; the drop handlers act only while DraggedControl is
-        ' set. DoDragDrop does not return until the drag ends.
-        DraggedControl.DoDragDrop("unused", DragDropEffects.Move Or DragDropEffects.Scroll)
+        ' set. DoDragDrop returns None when the drag is cancelled or dropped outside the list, and
+        ' the drag stops here; a drop on the list stops it in HandleDragDrop.
+        If DraggedControl.DoDragDrop("unused", DragDropEffects.Move Or DragDropEffects.Scroll) = DragDropEffects.None Then StopDragging(False)
     End Sub
     Private Sub HandleListItemDragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
         If Not DraggedControl Is Nothing Then
