@@ -54,6 +54,10 @@ Public Class MessageEditingTests
             l_Page.m_TimeOn.Value = 9000
             l_Page.m_CopyButton.PerformClick()
             Assert.Equal(3, l_List.PageCount())
+            ' A long run of digits is out of range, not a crash.
+            l_Page.m_TimeOn.m_TextBox.Text = "99999999"
+            l_Page.m_CopyButton.PerformClick()
+            Assert.Equal(3, l_List.PageCount())
             l_Page.m_TimeOn.Value = 2000
             l_Page.m_CopyButton.PerformClick()
             Assert.Equal(4, l_List.PageCount())

@@ -73,8 +73,8 @@ Public Class TextTrackbar
         Get
             Dim ReturnValue As Int32 = 0
 
-            ' Text that fails to parse, including empty text, reads as 0. With divisor 10, "2.5"
-            ' gives 25.
+            ' Text that fails to parse, including empty text, reads as 0, and so does a value past
+            ' Int32. With divisor 10, "2.5" gives 25.
             If DisplayDivisor = 1 Then
                 Int32.TryParse(m_TextBox.Text, ReturnValue)
             Else
@@ -82,7 +82,7 @@ Public Class TextTrackbar
 
                 Decimal.TryParse(m_TextBox.Text, Decimal_value)
 
-                ReturnValue = CInt(Decimal_value * m_DisplayDivisor)
+                If Math.Abs(Decimal_value) <= Int32.MaxValue / CDec(m_DisplayDivisor) Then ReturnValue = CInt(Decimal_value * m_DisplayDivisor)
             End If
 
             Return ReturnValue
@@ -183,7 +183,7 @@ Public Class TextTrackbar
             Return
         End If
 
-        If Me.m_DisplayDivisor < 1 Then
+        If Me.m_DisplayDivisor = 1 Then
             If Not Char.IsDigit(e.KeyChar) Then
                 e.Handled = True
             End If
