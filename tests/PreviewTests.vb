@@ -36,10 +36,19 @@ Public Class PreviewTests
 
     <Fact>
     Public Sub AdvancedScrollsItsFirstPageInFromTheRight()
-        ' PAGE 0 scrolls left until it fills LED columns 0 to 35.
-        ShowPreview(New AdvancedMessagePreview(DirectCast(SampleSets.CreateSetOfEachType()(3), AdvancedMessage), NewCreator()), _
-                    Function(l_First, l_Last) l_First > 500, _
-                    Function(l_First, l_Last) l_First = 3 AndAlso l_Last < 216)
+        ' PAGE 0 scrolls left until it fills LED columns 0 to 35, sooner at Very Fast than at Very
+        ' Slow.
+        Dim l_Times As New List(Of Long)
+        For Each l_Speed In {AdvancedPage.ScrollSpeedEnum.VeryFast, AdvancedPage.ScrollSpeedEnum.VerySlow}
+            Dim l_Message = DirectCast(SampleSets.CreateSetOfEachType()(3), AdvancedMessage)
+            l_Message.PageList(0).ScrollOnSpeed = l_Speed
+            Dim l_Watch = Stopwatch.StartNew()
+            ShowPreview(New AdvancedMessagePreview(l_Message, NewCreator()), _
+                        Function(l_First, l_Last) l_First > 500, _
+                        Function(l_First, l_Last) l_First = 3 AndAlso l_Last < 216)
+            l_Times.Add(l_Watch.ElapsedMilliseconds)
+        Next
+        Assert.True(l_Times(0) < l_Times(1), String.Join(" ms, ", l_Times) & " ms")
     End Sub
 
     <Fact>

@@ -132,9 +132,10 @@ Public Class AdvancedMessagePreview
 
 
     ''' <summary>
-    ''' Gives the timer period in ms between scroll steps, chosen by direction and speed. An
-    ''' unlisted speed takes its group's Fastest value. Directions outside these groups, such as
-    ''' Instantaneous, take 4. For example, Up at Medium gives 40 ms, which is 25 steps a second.
+    ''' Gives the timer period in ms between scroll steps, chosen by direction and speed: the
+    ''' faster the speed, the shorter the period. An unlisted speed takes its group's Very Slow
+    ''' value. Directions outside these groups, such as None, take 4. For example, Up at Fast
+    ''' gives 40 ms, which is 25 steps a second.
     ''' </summary>
     Private Function GetMsPerScroll(ByVal l_Page As AdvancedPage) As Integer
         Dim l_Result As Integer
@@ -144,10 +145,10 @@ Public Class AdvancedMessagePreview
                  AdvancedPage.DirectionEnum.Right
 
                 Select Case l_Page.ScrollOnSpeed
-                    Case AdvancedPage.ScrollSpeedEnum.VeryFast : l_Result = 16
-                    Case AdvancedPage.ScrollSpeedEnum.Fast : l_Result = 12
-                    Case AdvancedPage.ScrollSpeedEnum.Slow : l_Result = 8
-                    Case AdvancedPage.ScrollSpeedEnum.VerySlow : l_Result = 4
+                    Case AdvancedPage.ScrollSpeedEnum.VeryFast : l_Result = 4
+                    Case AdvancedPage.ScrollSpeedEnum.Fast : l_Result = 8
+                    Case AdvancedPage.ScrollSpeedEnum.Slow : l_Result = 12
+                    Case AdvancedPage.ScrollSpeedEnum.VerySlow : l_Result = 16
                     Case Else : l_Result = 16
                 End Select
 
@@ -155,10 +156,10 @@ Public Class AdvancedMessagePreview
                  AdvancedPage.DirectionEnum.Down
 
                 Select Case l_Page.ScrollOnSpeed
-                    Case AdvancedPage.ScrollSpeedEnum.VeryFast : l_Result = 60
-                    Case AdvancedPage.ScrollSpeedEnum.Fast : l_Result = 50
-                    Case AdvancedPage.ScrollSpeedEnum.Slow : l_Result = 40
-                    Case AdvancedPage.ScrollSpeedEnum.VerySlow : l_Result = 30
+                    Case AdvancedPage.ScrollSpeedEnum.VeryFast : l_Result = 30
+                    Case AdvancedPage.ScrollSpeedEnum.Fast : l_Result = 40
+                    Case AdvancedPage.ScrollSpeedEnum.Slow : l_Result = 50
+                    Case AdvancedPage.ScrollSpeedEnum.VerySlow : l_Result = 60
                     Case Else : l_Result = 60
                 End Select
 
@@ -166,10 +167,10 @@ Public Class AdvancedMessagePreview
                  AdvancedPage.DirectionEnum.OutScroll
 
                 Select Case l_Page.ScrollOnSpeed
-                    Case AdvancedPage.ScrollSpeedEnum.VeryFast : l_Result = 32
-                    Case AdvancedPage.ScrollSpeedEnum.Fast : l_Result = 12
-                    Case AdvancedPage.ScrollSpeedEnum.Slow : l_Result = 8
-                    Case AdvancedPage.ScrollSpeedEnum.VerySlow : l_Result = 4
+                    Case AdvancedPage.ScrollSpeedEnum.VeryFast : l_Result = 4
+                    Case AdvancedPage.ScrollSpeedEnum.Fast : l_Result = 8
+                    Case AdvancedPage.ScrollSpeedEnum.Slow : l_Result = 12
+                    Case AdvancedPage.ScrollSpeedEnum.VerySlow : l_Result = 32
                     Case Else : l_Result = 32
                 End Select
 
