@@ -59,10 +59,13 @@ Public Class PreviewTests
         Dim l_Scrollers As Func(Of Bitmap, Scroller)() = { _
             Function(b) New LeftScroller(b, l_Text, 6), Function(b) New RightScroller(b, l_Text, 6), _
             Function(b) New UpScroller(b, l_Text, 6), Function(b) New DownScroller(b, l_Text, 6), _
-            Function(b) New InScroller(b, l_Text, 6), Function(b) New OutScroller(b, l_Text, 6)}
-        ' One LED column (or row) of 6 pixels per step.
-        Dim l_ExpectedSteps = {96, 96, 7, 7, 96, 96}
-        For i = 0 To 5
+            Function(b) New InScroller(b, l_Text, 6), Function(b) New OutScroller(b, l_Text, 6), _
+            Function(b) New InScroller(b, l_Text, 1), Function(b) New OutScroller(b, l_Text, 0), _
+            Function(b) New UpScroller(b, l_Text, 0)}
+        ' One LED column (or row) of 6 pixels per step; a step of 0 or 1 still moves each edge one
+        ' pixel.
+        Dim l_ExpectedSteps = {96, 96, 7, 7, 96, 96, 288, 288, 42}
+        For i = 0 To l_Scrollers.Length - 1
             Dim l_Scroller = l_Scrollers(i)(New Bitmap(576, 42))
             Dim l_Steps = 1
             Do While l_Scroller.Scroll() AndAlso l_Steps < 1000

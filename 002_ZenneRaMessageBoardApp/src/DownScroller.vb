@@ -14,10 +14,10 @@ Partial Public Class DownScroller
         ' VB requires the base constructor call first, so it runs before the checks below.
         MyBase.New(l_Background, l_Arrival)
 
-        ' Zero is allowed, but a step of 0 never moves the source rectangle.
+        ' Zero is allowed and moves one pixel a step, since a step of 0 would never finish.
         If l_ScrollPixels < 0 Then Throw New ArgumentOutOfRangeException
         If Not l_Background.Size.Equals(l_Arrival.Size) Then Throw New ArgumentException("Bitmaps must be of identical size")
-        m_ScrollPixels = l_ScrollPixels
+        m_ScrollPixels = Math.Max(1, l_ScrollPixels)
         Reset()
     End Sub
 

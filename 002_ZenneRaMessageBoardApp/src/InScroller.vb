@@ -15,7 +15,8 @@ Partial Public Class InScroller
         If l_Background.Size.Equals(l_Arrival.Size) = False Then
             Throw New ArgumentException("Bitmaps must be of identical size")
         End If
-        m_ScrollPixels = l_ScrollPixels
+        ' Each side moves half the step, so a step of 0 or 1 moves each side one pixel.
+        m_ScrollPixels = Math.Max(2, l_ScrollPixels)
         Reset()
     End Sub
     Public Overrides Function Scroll() As Boolean

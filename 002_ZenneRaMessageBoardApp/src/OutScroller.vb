@@ -17,7 +17,8 @@ Partial Public Class OutScroller
             Throw New ArgumentException("Bitmaps must be of identical size")
         End If
 
-        m_ScrollPixels = l_ScrollPixels
+        ' Each edge moves half the step, so a step of 0 or 1 moves each edge one pixel.
+        m_ScrollPixels = Math.Max(2, l_ScrollPixels)
         Reset()
     End Sub
     Public Overrides Function Scroll() As Boolean

@@ -17,7 +17,8 @@ Partial Public Class UpScroller
             Throw New ArgumentException("Bitmaps must be of identical size")
         End If
 
-        m_ScrollPixels = l_ScrollPixels
+        ' A step of 0 would never finish, so it moves one pixel.
+        m_ScrollPixels = Math.Max(1, l_ScrollPixels)
 
         Reset()
     End Sub
