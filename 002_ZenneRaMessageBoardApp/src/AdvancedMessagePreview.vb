@@ -49,7 +49,7 @@ Public Class AdvancedMessagePreview
         Dim l_MasterPreviewImage As Bitmap = l_PreviewCreator.Image
         Image = l_MasterPreviewImage
 
-        For Each l_Page As AdvancedPage In l_Message.PageList
+        For Each l_Page As AdvancedPage In m_Message.PageList
             ' Reset before each page so that page's text is drawn on a blank image.
             l_PreviewCreator.Reset()
             l_PreviewCreator.DrawText(l_Page.Text, l_Page.Justification, l_Page.Font)
@@ -94,9 +94,10 @@ Public Class AdvancedMessagePreview
 
         ' Fill the current image with the off colour over the control's full size, so the preview
         ' is blank after stopping.
-        Dim l_Graphics As Graphics = Graphics.FromImage(Image)
-        l_Graphics.FillRectangle(New SolidBrush(m_OffBackColor), _
-                                 New Rectangle(0, 0, Width, Height))
+        Using l_Graphics As Graphics = Graphics.FromImage(Image), l_Brush As New SolidBrush(m_OffBackColor)
+            l_Graphics.FillRectangle(l_Brush, _
+                                     New Rectangle(0, 0, Width, Height))
+        End Using
     End Sub
 
 

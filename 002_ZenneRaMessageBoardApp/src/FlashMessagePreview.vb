@@ -77,9 +77,10 @@ Public Class FlashMessagePreview
             m_Timer.Dispose()
         End If
 
-        Dim l_Graphics As Graphics = Graphics.FromImage(Image)
-        l_Graphics.FillRectangle(New SolidBrush(m_OffBackColor), _
-                                 New Rectangle(0, 0, Width, Height))
+        Using l_Graphics As Graphics = Graphics.FromImage(Image), l_Brush As New SolidBrush(m_OffBackColor)
+            l_Graphics.FillRectangle(l_Brush, _
+                                     New Rectangle(0, 0, Width, Height))
+        End Using
     End Sub
 
 

@@ -28,6 +28,8 @@ Public Class PreviewImageCreator
     ''' </summary>
     Public Sub Reset()
         m_FinalBitmap = New Bitmap(m_FinalImageSize.Width, m_FinalImageSize.Height)
+        ' The previous bitmap lives on in its holders; only its graphics object is released.
+        If Not m_FinalImageGraphics Is Nothing Then m_FinalImageGraphics.Dispose()
         m_FinalImageGraphics = Graphics.FromImage(m_FinalBitmap)
 
         ' Nearest-neighbour scaling with a half-pixel offset turns each LED pixel into a sharp
@@ -117,6 +119,7 @@ Public Class PreviewImageCreator
                                        New Rectangle(New Point(l_ImageLeft, 0), m_FinalBitmap.Size), _
                                        New Rectangle(New Point(0, 0), l_TrialImage.Size), _
                                        GraphicsUnit.Pixel)
+        l_TrialImage.Dispose()
         If l_Style.IsMirrored Then
             Me.Image.RotateFlip(RotateFlipType.RotateNoneFlipX)
         End If

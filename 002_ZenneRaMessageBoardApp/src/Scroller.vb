@@ -36,7 +36,9 @@ Public MustInherit Class Scroller
     End Property
 
     Public Sub FillViewPort(l_Color As Color)
-        Gfx.FillRectangle(New SolidBrush(l_Color), New Rectangle(0, 0, m_ViewPort.Width, m_ViewPort.Height))
+        Using l_Brush As New SolidBrush(l_Color)
+            Gfx.FillRectangle(l_Brush, New Rectangle(0, 0, m_ViewPort.Width, m_ViewPort.Height))
+        End Using
     End Sub
     Protected Property SourceImage As Bitmap
         Set(value As Bitmap)

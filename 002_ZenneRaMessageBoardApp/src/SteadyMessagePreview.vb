@@ -30,8 +30,9 @@ Public Class SteadyMessagePreview
     End Sub
     Public Overrides Sub StopDisplaying()
         ' Blanks the shown bitmap in place back to the off colour.
-        Dim l_Gfx As Graphics = Graphics.FromImage(Me.Image)
-        l_Gfx.FillRectangle(New SolidBrush(m_OffBackColor), New Rectangle(0, 0, Me.Width, Me.Height))
+        Using l_Gfx As Graphics = Graphics.FromImage(Me.Image), l_Brush As New SolidBrush(m_OffBackColor)
+            l_Gfx.FillRectangle(l_Brush, New Rectangle(0, 0, Me.Width, Me.Height))
+        End Using
     End Sub
 
     Private m_Message As SteadyMessage
