@@ -36,10 +36,19 @@ Public Class PreviewTests
 
     <Fact>
     Public Sub AdvancedScrollsItsFirstPageInFromTheRight()
-        ' PAGE 0 scrolls left until it fills LED columns 0 to 35.
-        ShowPreview(New AdvancedMessagePreview(DirectCast(SampleSets.CreateSetOfEachType()(3), AdvancedMessage), NewCreator()), _
-                    Function(l_First, l_Last) l_First > 500, _
-                    Function(l_First, l_Last) l_First = 3 AndAlso l_Last < 216)
+        ' PAGE 0 scrolls left until it fills LED columns 0 to 35, sooner at Very Fast than at Very
+        ' Slow.
+        Dim l_Times As New List(Of Long)
+        For Each l_Speed In {AdvancedPage.ScrollSpeedEnum.VeryFast, AdvancedPage.ScrollSpeedEnum.VerySlow}
+            Dim l_Message = DirectCast(SampleSets.CreateSetOfEachType()(3), AdvancedMessage)
+            l_Message.PageList(0).ScrollOnSpeed = l_Speed
+            Dim l_Watch = Stopwatch.StartNew()
+            ShowPreview(New AdvancedMessagePreview(l_Message, NewCreator()), _
+                        Function(l_First, l_Last) l_First > 500, _
+                        Function(l_First, l_Last) l_First = 3 AndAlso l_Last < 216)
+            l_Times.Add(l_Watch.ElapsedMilliseconds)
+        Next
+        Assert.True(l_Times(0) < l_Times(1), String.Join(" ms, ", l_Times) & " ms")
     End Sub
 
     <Fact>
@@ -50,10 +59,13 @@ Public Class PreviewTests
         Dim l_Scrollers As Func(Of Bitmap, Scroller)() = { _
             Function(b) New LeftScroller(b, l_Text, 6), Function(b) New RightScroller(b, l_Text, 6), _
             Function(b) New UpScroller(b, l_Text, 6), Function(b) New DownScroller(b, l_Text, 6), _
-            Function(b) New InScroller(b, l_Text, 6), Function(b) New OutScroller(b, l_Text, 6)}
-        ' One LED column (or row) of 6 pixels per step.
-        Dim l_ExpectedSteps = {96, 96, 7, 7, 96, 96}
-        For i = 0 To 5
+            Function(b) New InScroller(b, l_Text, 6), Function(b) New OutScroller(b, l_Text, 6), _
+            Function(b) New InScroller(b, l_Text, 1), Function(b) New OutScroller(b, l_Text, 0), _
+            Function(b) New UpScroller(b, l_Text, 0)}
+        ' One LED column (or row) of 6 pixels per step; a step of 0 or 1 still moves each edge one
+        ' pixel.
+        Dim l_ExpectedSteps = {96, 96, 7, 7, 96, 96, 288, 288, 42}
+        For i = 0 To l_Scrollers.Length - 1
             Dim l_Scroller = l_Scrollers(i)(New Bitmap(576, 42))
             Dim l_Steps = 1
             Do While l_Scroller.Scroll() AndAlso l_Steps < 1000

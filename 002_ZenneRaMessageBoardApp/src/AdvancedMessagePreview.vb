@@ -49,7 +49,7 @@ Public Class AdvancedMessagePreview
         Dim l_MasterPreviewImage As Bitmap = l_PreviewCreator.Image
         Image = l_MasterPreviewImage
 
-        For Each l_Page As AdvancedPage In l_Message.PageList
+        For Each l_Page As AdvancedPage In m_Message.PageList
             ' Reset before each page so that page's text is drawn on a blank image.
             l_PreviewCreator.Reset()
             l_PreviewCreator.DrawText(l_Page.Text, l_Page.Justification, l_Page.Font)
@@ -94,9 +94,10 @@ Public Class AdvancedMessagePreview
 
         ' Fill the current image with the off colour over the control's full size, so the preview
         ' is blank after stopping.
-        Dim l_Graphics As Graphics = Graphics.FromImage(Image)
-        l_Graphics.FillRectangle(New SolidBrush(m_OffBackColor), _
-                                 New Rectangle(0, 0, Width, Height))
+        Using l_Graphics As Graphics = Graphics.FromImage(Image), l_Brush As New SolidBrush(m_OffBackColor)
+            l_Graphics.FillRectangle(l_Brush, _
+                                     New Rectangle(0, 0, Width, Height))
+        End Using
     End Sub
 
 
@@ -132,9 +133,10 @@ Public Class AdvancedMessagePreview
 
 
     ''' <summary>
-    ''' Gives the timer period in ms between scroll steps, chosen by direction and speed. An
-    ''' unlisted speed takes its group's Fastest value. Directions outside these groups, such as
-    ''' Instantaneous, take 4. For example, Up at Medium gives 40 ms, which is 25 steps a second.
+    ''' Gives the timer period in ms between scroll steps, chosen by direction and speed: the
+    ''' faster the speed, the shorter the period. An unlisted speed takes its group's Very Slow
+    ''' value. Directions outside these groups, such as None, take 4. For example, Up at Fast
+    ''' gives 40 ms, which is 25 steps a second.
     ''' </summary>
     Private Function GetMsPerScroll(ByVal l_Page As AdvancedPage) As Integer
         Dim l_Result As Integer
@@ -144,10 +146,10 @@ Public Class AdvancedMessagePreview
                  AdvancedPage.DirectionEnum.Right
 
                 Select Case l_Page.ScrollOnSpeed
-                    Case AdvancedPage.ScrollSpeedEnum.VeryFast : l_Result = 16
-                    Case AdvancedPage.ScrollSpeedEnum.Fast : l_Result = 12
-                    Case AdvancedPage.ScrollSpeedEnum.Slow : l_Result = 8
-                    Case AdvancedPage.ScrollSpeedEnum.VerySlow : l_Result = 4
+                    Case AdvancedPage.ScrollSpeedEnum.VeryFast : l_Result = 4
+                    Case AdvancedPage.ScrollSpeedEnum.Fast : l_Result = 8
+                    Case AdvancedPage.ScrollSpeedEnum.Slow : l_Result = 12
+                    Case AdvancedPage.ScrollSpeedEnum.VerySlow : l_Result = 16
                     Case Else : l_Result = 16
                 End Select
 
@@ -155,10 +157,10 @@ Public Class AdvancedMessagePreview
                  AdvancedPage.DirectionEnum.Down
 
                 Select Case l_Page.ScrollOnSpeed
-                    Case AdvancedPage.ScrollSpeedEnum.VeryFast : l_Result = 60
-                    Case AdvancedPage.ScrollSpeedEnum.Fast : l_Result = 50
-                    Case AdvancedPage.ScrollSpeedEnum.Slow : l_Result = 40
-                    Case AdvancedPage.ScrollSpeedEnum.VerySlow : l_Result = 30
+                    Case AdvancedPage.ScrollSpeedEnum.VeryFast : l_Result = 30
+                    Case AdvancedPage.ScrollSpeedEnum.Fast : l_Result = 40
+                    Case AdvancedPage.ScrollSpeedEnum.Slow : l_Result = 50
+                    Case AdvancedPage.ScrollSpeedEnum.VerySlow : l_Result = 60
                     Case Else : l_Result = 60
                 End Select
 
@@ -166,10 +168,10 @@ Public Class AdvancedMessagePreview
                  AdvancedPage.DirectionEnum.OutScroll
 
                 Select Case l_Page.ScrollOnSpeed
-                    Case AdvancedPage.ScrollSpeedEnum.VeryFast : l_Result = 32
-                    Case AdvancedPage.ScrollSpeedEnum.Fast : l_Result = 12
-                    Case AdvancedPage.ScrollSpeedEnum.Slow : l_Result = 8
-                    Case AdvancedPage.ScrollSpeedEnum.VerySlow : l_Result = 4
+                    Case AdvancedPage.ScrollSpeedEnum.VeryFast : l_Result = 4
+                    Case AdvancedPage.ScrollSpeedEnum.Fast : l_Result = 8
+                    Case AdvancedPage.ScrollSpeedEnum.Slow : l_Result = 12
+                    Case AdvancedPage.ScrollSpeedEnum.VerySlow : l_Result = 32
                     Case Else : l_Result = 32
                 End Select
 
