@@ -78,7 +78,7 @@ Public Class SerialLineTests
     End Sub
 
     <Fact>
-    Public Sub ParserKeepsTheFrameBehindACutOffOne()
+    Public Sub ParserFindsEachFrameOfABuffer()
         Dim l_Cut = New StartScanTxPacket().ToBytes()
         Dim l_Buffer As New List(Of Byte)(l_Cut.Take(l_Cut.Length - 1))
         l_Buffer.AddRange(New GetTargetListTxPacket().ToBytes())
@@ -86,6 +86,17 @@ Public Class SerialLineTests
         Dim l_Next = PacketParser.Parse(l_Buffer)
         Assert.NotNull(l_Next)
         Assert.Equal(GetTargetListTxPacket.Id, l_Next.PacketId)
+
+        ' A frame whose last CRC byte is &HFF, right before the next frame's delimiter, is whole.
+        Dim l_Frame As Byte() = Nothing
+        For i = 0 To 255
+            l_Frame = New FramedPacket(&H40, {CByte(i)}).ToBytes()
+            If l_Frame.Last() = &HFF Then Exit For
+        Next
+        l_Buffer.AddRange(l_Frame)
+        l_Buffer.AddRange(New GetTargetListTxPacket().ToBytes())
+        Assert.Equal(&H40, PacketParser.Parse(l_Buffer).PacketId)
+        Assert.Equal(GetTargetListTxPacket.Id, PacketParser.Parse(l_Buffer).PacketId)
     End Sub
 
     <Fact>

@@ -68,9 +68,12 @@ Namespace Packets
             declaredPacketLength = length0 Or length1
 
             ' If the declared packet length represents a packet that is too long then
-            '   just take the bytes before the next delimiter
+            '   just take the bytes before the next delimiter. A delimiter right at the
+            '   declared end shows the length is right, and the earlier match took in a
+            '   last CRC byte of &HFF.
             If packetEndIndex > 0 AndAlso _
-               declaredPacketLength > packetEndIndex Then
+               declaredPacketLength > packetEndIndex AndAlso _
+               PacketParser.SearchList(buffer, StartDelimiterArray, declaredPacketLength) <> declaredPacketLength Then
                 declaredPacketLength = packetEndIndex
             End If
 
