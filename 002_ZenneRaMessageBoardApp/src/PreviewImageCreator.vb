@@ -72,6 +72,7 @@ Public Class PreviewImageCreator
                                        New Rectangle(l_ImageLeft, 0, CInt(l_TrialImage.Width * HorizontalResizeRatio), m_FinalBitmap.Height), _
                                        New Rectangle(New Point(0, 0), l_TrialImage.Size), _
                                        GraphicsUnit.Pixel)
+        l_TrialImage.Dispose()
         ' The flip happens after drawing, so it mirrors the whole final image, background
         ' included.
         If l_Style.IsMirrored Then
