@@ -60,8 +60,10 @@ Public Module FormDriver
 
     ''' <summary>
     ''' Types the path into a file dialog's name box and clicks its Open or Save button.
+    ''' Mono's dialog starts in the Desktop folder and refuses any name while that folder is missing.
     ''' </summary>
     Public Function ChooseFile(ByVal l_Path As String) As Action(Of Form)
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop))
         Return Sub(f)
                    f.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = l_Path
                    DirectCast(f.AcceptButton, Button).PerformClick()
