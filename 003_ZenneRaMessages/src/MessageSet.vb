@@ -170,13 +170,13 @@ Public Class MessageSet
     ''' first empty slot, and messages beyond that gap keep their numbers. Example: with slots 3, 4,
     ''' 5 and 7 filled, deleting 3 moves 4 to 3 and 5 to 4, clears 5, leaves 7, and reports 3, 4, 5.
     ''' </summary>
-    Public Function Delete(ByVal Msg As Message, ByVal ShiftAdajcentNumbers As Boolean) As Boolean
+    Public Function Delete(ByVal Msg As Message, ByVal ShiftAdjacentNumbers As Boolean) As Boolean
         Dim l_Number As Integer
 
         If Msg Is Nothing Then Return False
         l_Number = GetNumber(Msg)
         If l_Number >= 0 Then
-            If ShiftAdajcentNumbers Then
+            If ShiftAdjacentNumbers Then
                 Dim l_Index As Integer
                 Dim l_ChangedNumbers As New List(Of Integer)
 
