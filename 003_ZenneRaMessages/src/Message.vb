@@ -350,27 +350,27 @@ Public MustInherit Class Message
 
             Case TypeEnum.Steady
 
-                Dim BasePage As SteadyMessage = CType(otherMessage, SteadyMessage)
+                Dim otherSteady As SteadyMessage = CType(otherMessage, SteadyMessage)
 
-                Return BasePage.Equals(Me)
+                Return otherSteady.Equals(Me)
 
             Case TypeEnum.Scroll
 
-                Dim BasePage As ScrollMessage = CType(otherMessage, ScrollMessage)
+                Dim otherScroll As ScrollMessage = CType(otherMessage, ScrollMessage)
 
-                Return BasePage.Equals(Me)
+                Return otherScroll.Equals(Me)
 
             Case TypeEnum.Flash
 
-                Dim BasePage As FlashMessage = CType(otherMessage, FlashMessage)
+                Dim otherFlash As FlashMessage = CType(otherMessage, FlashMessage)
 
-                Return BasePage.Equals(Me)
+                Return otherFlash.Equals(Me)
 
             Case TypeEnum.Advanced
 
-                Dim BasePage As AdvancedMessage = CType(otherMessage, AdvancedMessage)
+                Dim otherAdvanced As AdvancedMessage = CType(otherMessage, AdvancedMessage)
 
-                Return BasePage.Equals(Me)
+                Return otherAdvanced.Equals(Me)
 
             Case Else
 

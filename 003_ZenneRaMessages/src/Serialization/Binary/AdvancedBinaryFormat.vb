@@ -245,21 +245,21 @@ Friend Class AdvancedBinaryFormat
         Dim l_ByteValue As Byte
         Dim l_AllData As New List(Of Byte())
         Dim l_StartByte As Integer
-        Dim l_Page As Integer
+        Dim l_Index As Integer
 
         l_StartByte = StartIndex
 
         ' A 0 counts as a terminator only from the text offset onward, since header bytes may be
         ' 0. Each chunk includes its terminator, and bytes after the last accepted 0 are not
         ' returned.
-        For l_Page = StartIndex To EndIndex - 1
-            If l_Page - l_StartByte >= MinPageLength - 1 Then
-                l_Reader.BaseStream.Position = l_Page
+        For l_Index = StartIndex To EndIndex - 1
+            If l_Index - l_StartByte >= MinPageLength - 1 Then
+                l_Reader.BaseStream.Position = l_Index
                 l_ByteValue = l_Reader.ReadByte()
                 If l_ByteValue = 0 Then
                     l_Reader.BaseStream.Position = l_StartByte
-                    l_AllData.Add(l_Reader.ReadBytes(l_Page - l_StartByte + 1))
-                    l_StartByte = l_Page + 1
+                    l_AllData.Add(l_Reader.ReadBytes(l_Index - l_StartByte + 1))
+                    l_StartByte = l_Index + 1
                     l_Reader.BaseStream.Position = l_StartByte
                 End If
             End If

@@ -167,7 +167,7 @@ Public Class BinarySerialization
         Dim StartIndex As Integer = 0
         Dim LengthInBytes As Integer = 0
 
-        Dim set_header As MessageSet = DeserializeSetHeader(l_Bytes)
+        Dim result As MessageSet = DeserializeSetHeader(l_Bytes)
         Dim msg As Message
 
         ' Records begin right after the fixed header. Each step advances by the size the previous
@@ -176,11 +176,11 @@ Public Class BinarySerialization
         StartIndex = SetHeaderLength
         While (StartIndex < l_Bytes.Length)
             msg = DeserializeMessage(l_Bytes, StartIndex, LengthInBytes)
-            set_header.Add(msg)
+            result.Add(msg)
             StartIndex += LengthInBytes
         End While
 
-        Return set_header
+        Return result
     End Function
     Public Shared Function DateTimeToUnixTime(ByVal time As DateTime) As ULong
         Try

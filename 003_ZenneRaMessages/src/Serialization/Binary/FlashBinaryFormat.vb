@@ -34,17 +34,17 @@ Friend Class FlashBinaryFormat
     End Sub
     Protected Overrides Function GetDisplayData() As System.Collections.Generic.List(Of Byte)
         Dim DisplayData As New List(Of Byte)
-        Dim mgbFlash As FlashMessage = DirectCast(Message, FlashMessage)
+        Dim l_Message As FlashMessage = DirectCast(Message, FlashMessage)
 
         DisplayData.Add(MessageType)
         ' Stored in tenths. The / operator gives a Double that the Byte conversion rounds half to
         ' even. So 123 is written as 12 and reads back as 120, and 125 also becomes 12. Rates that
         ' round above 255 tenths do not fit the byte.
-        DisplayData.Add(mgbFlash.FlashRate / 10)
+        DisplayData.Add(l_Message.FlashRate / 10)
         ' Stored as a single byte, so the value must lie between 0 and 255.
-        DisplayData.Add(mgbFlash.TimeOnPercent)
+        DisplayData.Add(l_Message.TimeOnPercent)
 
-        For Each Page As FlashPage In mgbFlash.PageList
+        For Each Page As FlashPage In l_Message.PageList
             ' One byte carries both font and justification, always with &H80 set; bold and
             ' right-justified gives &H89.
             DisplayData.Add(GetFontFlags(Page.Font) Or GetJustificationFlags(Page.Justification))

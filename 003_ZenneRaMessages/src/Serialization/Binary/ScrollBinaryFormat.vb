@@ -36,164 +36,164 @@ Namespace Serialization.Binary
             l_Data.Add(MessageType)
             l_Data.Add(Me.GetFontFlags(l_Message.Page.Font))
 
-            Dim l_MessageTextTest As Char() = CType(l_Message.Page.Text, Char())
+            Dim l_MessageText As Char() = CType(l_Message.Page.Text, Char())
             Dim i As Integer = 0
             ' The array starts with one byte per character and grows only for « and », which each
             ' take two bytes.
-            Dim l_ConvertedMessageTextLite As Byte() = New Byte(l_MessageTextTest.Length - 1) {}
-            For Each l_Character As Char In l_MessageTextTest
+            Dim l_ConvertedMessageText As Byte() = New Byte(l_MessageText.Length - 1) {}
+            For Each l_Character As Char In l_MessageText
                 ' Asc uses the current ANSI code page. The Greek letters are mapped only when Asc
                 ' returns a value below &H7F for them, because their checks sit in this branch.
                 If (Asc(l_Character) < &H7F) Then
-                    l_ConvertedMessageTextLite(i) = Asc(l_Character)
+                    l_ConvertedMessageText(i) = Asc(l_Character)
 
-                    If (l_Character = "Σ"c) Then l_ConvertedMessageTextLite(i) = &H1A
-                    If (l_Character = "Ψ"c) Then l_ConvertedMessageTextLite(i) = &H1D
-                    If (l_Character = "Ω"c) Then l_ConvertedMessageTextLite(i) = &H1E
-                    If (l_Character = "Π"c) Then l_ConvertedMessageTextLite(i) = &H19
+                    If (l_Character = "Σ"c) Then l_ConvertedMessageText(i) = &H1A
+                    If (l_Character = "Ψ"c) Then l_ConvertedMessageText(i) = &H1D
+                    If (l_Character = "Ω"c) Then l_ConvertedMessageText(i) = &H1E
+                    If (l_Character = "Π"c) Then l_ConvertedMessageText(i) = &H19
                 Else
                     ' Characters at or above &H7F get the display unit's own codes. This table
                     ' matches the one used for steady messages.
                     Select Case l_Character
                         Case "¯"c
-                            l_ConvertedMessageTextLite(i) = &HFF
+                            l_ConvertedMessageText(i) = &HFF
                         Case "±"c
-                            l_ConvertedMessageTextLite(i) = &HA2
+                            l_ConvertedMessageText(i) = &HA2
                         Case "Ð"c
-                            l_ConvertedMessageTextLite(i) = &HA6
+                            l_ConvertedMessageText(i) = &HA6
                         Case "Þ"c
-                            l_ConvertedMessageTextLite(i) = &HAF
+                            l_ConvertedMessageText(i) = &HAF
                         Case "¦"c
-                            l_ConvertedMessageTextLite(i) = &HB8
+                            l_ConvertedMessageText(i) = &HB8
                         Case "½"c
-                            l_ConvertedMessageTextLite(i) = &HF5
+                            l_ConvertedMessageText(i) = &HF5
                         Case "¼"c
-                            l_ConvertedMessageTextLite(i) = &HF6
+                            l_ConvertedMessageText(i) = &HF6
                         Case "×"c
-                            l_ConvertedMessageTextLite(i) = &HF7
+                            l_ConvertedMessageText(i) = &HF7
                         Case "€"c
-                            l_ConvertedMessageTextLite(i) = &H14
+                            l_ConvertedMessageText(i) = &H14
                         Case "Ƒ"c
-                            l_ConvertedMessageTextLite(i) = &HE8
+                            l_ConvertedMessageText(i) = &HE8
                         Case "Ç"c
-                            l_ConvertedMessageTextLite(i) = &H80
+                            l_ConvertedMessageText(i) = &H80
                         Case "Š"c
-                            l_ConvertedMessageTextLite(i) = &HA3
+                            l_ConvertedMessageText(i) = &HA3
                         Case "Ž"c
-                            l_ConvertedMessageTextLite(i) = &HA1
+                            l_ConvertedMessageText(i) = &HA1
                         Case "†"c
-                            l_ConvertedMessageTextLite(i) = &H11
+                            l_ConvertedMessageText(i) = &H11
                         Case "‡"c
-                            l_ConvertedMessageTextLite(i) = &HB7
+                            l_ConvertedMessageText(i) = &HB7
                         Case "£"c
-                            l_ConvertedMessageTextLite(i) = &HE5
+                            l_ConvertedMessageText(i) = &HE5
                         Case "¥"c
-                            l_ConvertedMessageTextLite(i) = &HE6
+                            l_ConvertedMessageText(i) = &HE6
                         Case "§"c
-                            l_ConvertedMessageTextLite(i) = &H12
+                            l_ConvertedMessageText(i) = &H12
                         Case "µ"c
-                            l_ConvertedMessageTextLite(i) = &H18
+                            l_ConvertedMessageText(i) = &H18
                         Case "Ø"c
-                            l_ConvertedMessageTextLite(i) = &HEE
+                            l_ConvertedMessageText(i) = &HEE
                         Case "¡"c
-                            l_ConvertedMessageTextLite(i) = &HE9
+                            l_ConvertedMessageText(i) = &HE9
                         Case "¢"c
-                            l_ConvertedMessageTextLite(i) = &HE4
+                            l_ConvertedMessageText(i) = &HE4
                         Case "À"c
-                            l_ConvertedMessageTextLite(i) = &HFC
+                            l_ConvertedMessageText(i) = &HFC
                         Case "Á"c
-                            l_ConvertedMessageTextLite(i) = &HFB
+                            l_ConvertedMessageText(i) = &HFB
                         Case "Â"c
-                            l_ConvertedMessageTextLite(i) = &H8F
+                            l_ConvertedMessageText(i) = &H8F
                         Case "Ã"c
-                            l_ConvertedMessageTextLite(i) = &HEA
+                            l_ConvertedMessageText(i) = &HEA
                         Case "Ä"c
-                            l_ConvertedMessageTextLite(i) = &H8E
+                            l_ConvertedMessageText(i) = &H8E
                         Case "Å"c
-                            l_ConvertedMessageTextLite(i) = &HFD
+                            l_ConvertedMessageText(i) = &HFD
                         Case "È"c
-                            l_ConvertedMessageTextLite(i) = &HB1
+                            l_ConvertedMessageText(i) = &HB1
                         Case "É"c
-                            l_ConvertedMessageTextLite(i) = &H90
+                            l_ConvertedMessageText(i) = &H90
                         Case "Ê"c
-                            l_ConvertedMessageTextLite(i) = &HB2
+                            l_ConvertedMessageText(i) = &HB2
                         Case "Ë"c
-                            l_ConvertedMessageTextLite(i) = &H91
+                            l_ConvertedMessageText(i) = &H91
                         Case "Ï"c
-                            l_ConvertedMessageTextLite(i) = &H8B
+                            l_ConvertedMessageText(i) = &H8B
                         Case "Î"c
-                            l_ConvertedMessageTextLite(i) = &H8C
+                            l_ConvertedMessageText(i) = &H8C
                         Case "Í"c
-                            l_ConvertedMessageTextLite(i) = &HE1
+                            l_ConvertedMessageText(i) = &HE1
                         Case "Ì"c
-                            l_ConvertedMessageTextLite(i) = &H8D
+                            l_ConvertedMessageText(i) = &H8D
                         Case "Ò"c
-                            l_ConvertedMessageTextLite(i) = &HDB
+                            l_ConvertedMessageText(i) = &HDB
                         Case "Ó"c
-                            l_ConvertedMessageTextLite(i) = &HDC
+                            l_ConvertedMessageText(i) = &HDC
                         Case "Ô"c
-                            l_ConvertedMessageTextLite(i) = &HDD
+                            l_ConvertedMessageText(i) = &HDD
                         Case "Õ"c
-                            l_ConvertedMessageTextLite(i) = &HEC
+                            l_ConvertedMessageText(i) = &HEC
                         Case "Ö"c
-                            l_ConvertedMessageTextLite(i) = &H99
+                            l_ConvertedMessageText(i) = &H99
                         Case "Ù"c
-                            l_ConvertedMessageTextLite(i) = &H97
+                            l_ConvertedMessageText(i) = &H97
                         Case "Ú"c
-                            l_ConvertedMessageTextLite(i) = &HE3
+                            l_ConvertedMessageText(i) = &HE3
                         Case "Û"c
-                            l_ConvertedMessageTextLite(i) = &H96
+                            l_ConvertedMessageText(i) = &H96
                         Case "Ü"c
-                            l_ConvertedMessageTextLite(i) = &H9A
+                            l_ConvertedMessageText(i) = &H9A
                         Case "Ý"c
-                            l_ConvertedMessageTextLite(i) = &H87
+                            l_ConvertedMessageText(i) = &H87
                         Case "Ÿ"c
-                            l_ConvertedMessageTextLite(i) = &H98
+                            l_ConvertedMessageText(i) = &H98
                         Case "¿"c
-                            l_ConvertedMessageTextLite(i) = &H9F
+                            l_ConvertedMessageText(i) = &H9F
                         Case "Æ"c
-                            l_ConvertedMessageTextLite(i) = &H92
+                            l_ConvertedMessageText(i) = &H92
                         Case "Œ"c
-                            l_ConvertedMessageTextLite(i) = &H93
+                            l_ConvertedMessageText(i) = &H93
                         Case "Ñ"c
-                            l_ConvertedMessageTextLite(i) = &H9C
+                            l_ConvertedMessageText(i) = &H9C
                         Case "°"c
-                            l_ConvertedMessageTextLite(i) = &HDF
+                            l_ConvertedMessageText(i) = &HDF
                         Case "™"c
-                            l_ConvertedMessageTextLite(i) = &H10
+                            l_ConvertedMessageText(i) = &H10
                         Case "¶"c
-                            l_ConvertedMessageTextLite(i) = &H13
+                            l_ConvertedMessageText(i) = &H13
                         Case "÷"c
-                            l_ConvertedMessageTextLite(i) = &HF8
+                            l_ConvertedMessageText(i) = &HF8
                         Case "‹"c
-                            l_ConvertedMessageTextLite(i) = &HE
+                            l_ConvertedMessageText(i) = &HE
                         Case "›"c
-                            l_ConvertedMessageTextLite(i) = &HF
+                            l_ConvertedMessageText(i) = &HF
                         ' These are the UTF-8 pairs C2 AB and C2 BB, which GetTextFromBytes on read
                         ' turns back into the same character.
                         Case "«"c
-                            l_ConvertedMessageTextLite(i) = &HC2
+                            l_ConvertedMessageText(i) = &HC2
                             ' This adds one byte, and the extra i += 1 moves past the first of the
                             ' pair. For example, "»B" becomes C2 BB 42.
-                            ReDim Preserve l_ConvertedMessageTextLite(l_ConvertedMessageTextLite.Length)
+                            ReDim Preserve l_ConvertedMessageText(l_ConvertedMessageText.Length)
                             i += 1
-                            l_ConvertedMessageTextLite(i) = &HAB
+                            l_ConvertedMessageText(i) = &HAB
                         Case "»"c
-                            l_ConvertedMessageTextLite(i) = &HC2
-                            ReDim Preserve l_ConvertedMessageTextLite(l_ConvertedMessageTextLite.Length)
+                            l_ConvertedMessageText(i) = &HC2
+                            ReDim Preserve l_ConvertedMessageText(l_ConvertedMessageText.Length)
                             i += 1
-                            l_ConvertedMessageTextLite(i) = &HBB
+                            l_ConvertedMessageText(i) = &HBB
                         ' Any other character is written as "?", as Asc gives for one outside the
                         ' code page, since a 0 would end the text there.
                         Case Else
-                            l_ConvertedMessageTextLite(i) = Asc("?"c)
+                            l_ConvertedMessageText(i) = Asc("?"c)
                     End Select
                 End If
                 ' i advances per output byte, not per character.
                 i += 1
             Next
 
-            l_Data.AddRange(l_ConvertedMessageTextLite)
+            l_Data.AddRange(l_ConvertedMessageText)
 
             'message terminator
             l_Data.Add(0)
