@@ -252,10 +252,7 @@ Public Class AdvancedPage
 
         ' Every added field is a value already copied by MemberwiseClone, so only the base font
         ' copy is needed.
-        Dim copy As AdvancedPage = CType(MyBase.DeepCopy(), AdvancedPage)
-
-
-        Return copy
+        Return MyBase.DeepCopy()
 
     End Function
 

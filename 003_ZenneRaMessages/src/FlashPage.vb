@@ -110,9 +110,7 @@ Public Class FlashPage
 
         ' Justification is a value field already copied by MemberwiseClone, so the base copy is
         ' complete.
-        Dim copy As FlashPage = CType(MyBase.DeepCopy(), FlashPage)
-
-        Return copy
+        Return MyBase.DeepCopy()
 
     End Function
 

@@ -266,13 +266,12 @@ Public Class MessageSet
 
     Public Function GetEnumeratorForMsg() As IEnumerator(Of Message) _
      Implements IEnumerable(Of Message).GetEnumerator
-        Dim l_Enumerator As New MessageListEnumerator(Me)
-        Return l_Enumerator
+        Return New MessageListEnumerator(Me)
     End Function
 
     Public Function GetEnumerator() As IEnumerator _
      Implements IEnumerable.GetEnumerator
-        Return DirectCast(New MessageListEnumerator(Me), IEnumerator)
+        Return New MessageListEnumerator(Me)
     End Function
 
     ''' <summary>

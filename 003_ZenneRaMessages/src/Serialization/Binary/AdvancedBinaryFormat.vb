@@ -78,8 +78,8 @@ Friend Class AdvancedBinaryFormat
 
         For Each Page As AdvancedPage In l_Message.PageList
             ' Combine the text style with the fonts
-            l_DisplayData.Add(CByte(CInt(GetFontFlags(Page.Font)) Or _
-              CInt(GetJustificationFlags(Page.Justification))))
+            l_DisplayData.Add(GetFontFlags(Page.Font) Or _
+              GetJustificationFlags(Page.Justification))
             l_DisplayData.Add(GetAdvancedAttributeFlags(Page))
             ' High byte first. The masks keep each part within a byte, and bits of TimeOn above
             ' the low 16 are dropped.
@@ -334,7 +334,7 @@ Friend Class AdvancedBinaryFormat
         Dim l_ScrollSpeedValue As Integer
 
         ' The mask leaves only 0, 8, &H10 or &H18, so clear speed bits decode as VeryFast.
-        l_ScrollSpeedValue = ByteValue And CInt(ScrollSpeedMask)
+        l_ScrollSpeedValue = ByteValue And ScrollSpeedMask
         If l_ScrollSpeedValue = VeryFastBitValue Then Return AdvancedPage.ScrollSpeedEnum.VeryFast
         If l_ScrollSpeedValue = VerySlowBitValue Then Return AdvancedPage.ScrollSpeedEnum.VerySlow
         If l_ScrollSpeedValue = SlowBitValue Then Return AdvancedPage.ScrollSpeedEnum.Slow

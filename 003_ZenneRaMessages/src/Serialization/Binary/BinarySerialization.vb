@@ -86,7 +86,6 @@ Public Class BinarySerialization
         bytes.Add(NullByte)
 
         'Set Time
-        Dim Time As ULong = DateTimeToUnixTime(msgSet.Time)
         bytes.AddRange(System.BitConverter.GetBytes(DateTimeToUnixTime(msgSet.Time)))
 
         'Set Password
@@ -137,7 +136,6 @@ Public Class BinarySerialization
         Dim l_SetName, l_SetPassword, l_FPassword As String
         Dim l_SetTime As ULong
         Dim l_ASCII As Text.Encoding = Text.Encoding.ASCII
-        Dim lengthInBytes As Integer = 0
 
         Try
             l_Index = SetNameIndex
