@@ -186,7 +186,7 @@ Public MustInherit Class Message
         Set(ByVal value As Integer)
 
             ' Valid range is 0 to 511 inclusive, 512 numbers in all.
-            If (value < 0 Or value > 511) Then
+            If (value < 0 Or value > MessageSet.MaxMessageNumber) Then
 
                 Throw New ArgumentException( _
                     String.Format("A message number of {0} is not valid", value))

@@ -198,14 +198,14 @@ Friend Class AdvancedBinaryFormat
         ' the reader was left is ignored.
         If l_DisplayDataReader.BaseStream.Length < MinDataLength Then _
             Throw New BinaryFormatException("Not enough display data")
-        l_DisplayDataReader.BaseStream.Position = 0
+        l_DisplayDataReader.BaseStream.Position = MessageTypeIndex
         If l_DisplayDataReader.ReadByte() <> MessageType Then _
          Throw New BinaryFormatException("Incorrect message type")
 
         ' Pages start right after the type byte.
         l_AllBytes = SplitDataOnNullByte( _
          l_DisplayDataReader, _
-         1, _
+         PageStartIndex, _
          CInt(l_DisplayDataReader.BaseStream.Length - 1))
 
         For Each l_PageBytes As Byte() In l_AllBytes

@@ -340,7 +340,7 @@ Friend Class FlashBinaryFormat
             Throw New BinaryFormatException("Not enough display data")
         End If
 
-        l_DisplayDataReader.BaseStream.Position = 0
+        l_DisplayDataReader.BaseStream.Position = MessageTypeIndex
         If l_DisplayDataReader.ReadByte() <> MessageType Then
             Throw New BinaryFormatException("Incorrect message type")
         End If
