@@ -264,9 +264,9 @@ Public Class AdvancedPage
     ''' <remarks></remarks>
     Public Overrides Function Equals(ByVal obj As Object) As Boolean
 
-        Dim otherMessage As AdvancedPage = TryCast(obj, AdvancedPage)
+        Dim otherPage As AdvancedPage = TryCast(obj, AdvancedPage)
 
-        If (otherMessage Is Nothing) Then
+        If (otherPage Is Nothing) Then
 
             Return MyBase.Equals(obj)
 
@@ -274,11 +274,11 @@ Public Class AdvancedPage
 
         ' Font is not compared, so pages that differ only in bold or mirroring are equal.
         Dim sameVal As Boolean = _
-            (Justification = otherMessage.Justification And _
-            ScrollOnDirection() = otherMessage.ScrollOnDirection() And _
-           ScrollOnSpeed() = otherMessage.ScrollOnSpeed() And _
-           TimeOn() = otherMessage.TimeOn() And _
-           Text.Equals(otherMessage.Text))
+            (Justification = otherPage.Justification And _
+            ScrollOnDirection() = otherPage.ScrollOnDirection() And _
+           ScrollOnSpeed() = otherPage.ScrollOnSpeed() And _
+           TimeOn() = otherPage.TimeOn() And _
+           Text.Equals(otherPage.Text))
 
         Return sameVal
 

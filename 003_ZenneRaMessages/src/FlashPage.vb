@@ -122,9 +122,9 @@ Public Class FlashPage
     ''' <remarks></remarks>
     Public Overrides Function Equals(ByVal obj As Object) As Boolean
 
-        Dim otherMessage As FlashPage = TryCast(obj, FlashPage)
+        Dim otherPage As FlashPage = TryCast(obj, FlashPage)
 
-        If (otherMessage Is Nothing) Then
+        If (otherPage Is Nothing) Then
 
             Return MyBase.Equals(obj)
 
@@ -132,8 +132,8 @@ Public Class FlashPage
 
         ' Font is not compared, so pages that differ only in bold or mirroring are equal.
         Dim sameVal As Boolean = _
-            (Justification = otherMessage.Justification And _
-            Text.Equals(otherMessage.Text))
+            (Justification = otherPage.Justification And _
+            Text.Equals(otherPage.Text))
 
         Return sameVal
 

@@ -40,13 +40,13 @@ Partial Public Class SteadyMessage
     Public Overrides Function Equals(ByVal obj As Object) As Boolean
         Dim l_Return As Boolean
 
-        Dim l_Test As SteadyMessage = TryCast(obj, SteadyMessage)
-        If l_Test Is Nothing Then
+        Dim l_SteadyMsg As SteadyMessage = TryCast(obj, SteadyMessage)
+        If l_SteadyMsg Is Nothing Then
             l_Return = MyBase.Equals(obj)
         Else
             ' This compares the same four fields that GetHashCode combines. And evaluates
             ' every comparison, not just until one fails.
-            l_Return = (Name.Equals(l_Test.Name) And Number = l_Test.Number And ModuleId = l_Test.ModuleId And Page.Equals(l_Test.Page))
+            l_Return = (Name.Equals(l_SteadyMsg.Name) And Number = l_SteadyMsg.Number And ModuleId = l_SteadyMsg.ModuleId And Page.Equals(l_SteadyMsg.Page))
         End If
 
         Return l_Return
