@@ -358,7 +358,7 @@ Public Class Connection
             Dim packetId As Byte = e.RxPacket.PacketId
         Catch ex As PacketFormatException
             Trace.TraceWarning("{0} contained invalid message data", e.RxPacket.ToString)
-            SendError(e.RxPacket, 0)
+            SendError(e.RxPacket, CommandResult.ResultEnum.Unspecified)
         End Try
     End Sub
 

@@ -249,17 +249,17 @@ Public Class ConnectionTargetManager
             ' Other packet ids are ignored; only PacketFormatException is caught, so any other
             ' exception reaches the receiver's caller.
             Select Case e.RxPacket.PacketId
-                Case 8
+                Case ScanCompleteRxPacket.Id
                     HandleScanCompletePacketReceived(e.RxPacket)
-                Case 9
+                Case TargetListRxPacket.Id
                     HandleTargetListPacketReceived(e.RxPacket)
-                Case 10
+                Case TargetInfoRxPacket.Id
                     HandleTargetInfoPacketReceived(e.RxPacket)
             End Select
         Catch ex As PacketFormatException
             'Since the packet we got in was invalid, send an error packet and discard this packet
             Trace.TraceWarning("{0} contained invalid message data", e.RxPacket.ToString())
-            m_PacketSender.SendPacket(New ErrorTxPacket(e.RxPacket, 0))
+            m_PacketSender.SendPacket(New ErrorTxPacket(e.RxPacket, CommandResult.ResultEnum.Unspecified))
         End Try
     End Sub
 
@@ -273,18 +273,18 @@ Public Class ConnectionTargetManager
 
         'Check to see if we should handle the "packet sent" event
         Select Case e.TxPacket.PacketId
-            Case 4
+            Case StartScanTxPacket.Id
                 'Set a timer for the scan timeout
                 If State = StateEnum.Scanning Then
                     ' The timeout counts from when the send completed, not from when
                     ' ScanForTargets was called.
                     m_ScanTimer.Change(m_ScanTimeout, Timeout.Infinite)
                 End If
-            ' VB cases do not fall through, so ids 5 and 6 do nothing here; only 7 requests target
-            ' info.
-            Case 5
-            Case 6
-            Case 7
+            ' VB cases do not fall through, so the target list and target info packets do nothing
+            ' here; only select target requests target info.
+            Case GetTargetListTxPacket.Id
+            Case GetTargetInfoTxPacket.Id
+            Case SelectTargetTxPacket.Id
                 RequestTargetInfo()
         End Select
     End Sub
@@ -298,7 +298,7 @@ Public Class ConnectionTargetManager
         End SyncLock
 
         Select Case e.TxPacket.PacketId
-            Case 4
+            Case StartScanTxPacket.Id
                 SyncLock m_StateLock
                     If State = StateEnum.Scanning Then
                         Trace.TraceError("Failed to send start scan packet because {0}", e.ErrorCode.ToString())
@@ -307,7 +307,7 @@ Public Class ConnectionTargetManager
                         RaiseEvent ScanComplete(Me, New ScanCompleteEventArgs(e.ErrorCode))
                     End If
                 End SyncLock
-            Case 7
+            Case SelectTargetTxPacket.Id
                 ' The index guard avoids reading past the end of the id list; the refresh then
                 ' moves on, so one failing target does not stall it.
                 If m_IdListIndex < m_IdList.Count Then
@@ -316,7 +316,7 @@ Public Class ConnectionTargetManager
                 SelectNextTarget()
             ' This failure ends the whole refresh with RefreshInfoComplete, which carries no error
             ' code.
-            Case 5
+            Case GetTargetListTxPacket.Id
                 SyncLock m_StateLock
                     If State = StateEnum.RefreshingInfo Then
                         Trace.TraceError("Failed to get target list because {0}", e.ErrorCode.ToString())
@@ -324,7 +324,7 @@ Public Class ConnectionTargetManager
                         RaiseEvent RefreshInfoComplete(Me, EventArgs.Empty)
                     End If
                 End SyncLock
-            Case 6
+            Case GetTargetInfoTxPacket.Id
                 If m_IdListIndex < m_IdList.Count Then
                     Trace.TraceError("Failed to get target info for {0} because {1}", m_IdList(m_IdListIndex), e.ErrorCode.ToString())
                 End If

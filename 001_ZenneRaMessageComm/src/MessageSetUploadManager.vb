@@ -71,7 +71,7 @@ Public Class MessageSetUploadManager
     ' The arguments, not the fields, which another thread may already have cleared.
     Trace.TraceInformation("Started upload of message set ({0}) to {1}", msgSet.ToString, target.ToString)
 
-    ' Sent outside the lock. Its completion (id &H3 in HandlePacketSent) starts the first message.
+    ' Sent outside the lock. Its completion (in HandlePacketSent) sends the message set.
     m_Connection.SendPacket(New SelectTargetTxPacket(target))
     Return True
   End Function
@@ -230,9 +230,9 @@ Public Class MessageSetUploadManager
     If IsDone Then Return                                     ' Do nothing if no upload in progress
 
     Select Case e.TxPacket.PacketId
-      Case &HFE : HandleMessageSent()                           ' Last message has been sent; send another
-      Case &H3 : UploadNextMessage()                          ' Target has been selected; advance to the first message
-      Case &H7 : UploadMessageSet()
+      Case MessageTxPacket.Id : HandleMessageSent()             ' Last message has been sent; send another
+      Case MessageSetTxPacket.Id : UploadNextMessage()          ' Message set has been sent; advance to the first message
+      Case SelectTargetTxPacket.Id : UploadMessageSet()         ' Target has been selected; send the message set
     End Select
   End Sub
 
@@ -243,9 +243,9 @@ Public Class MessageSetUploadManager
     ' then do not abort the upload.
     Dim failEvent As CommandFailureEventArgs = Nothing
     Select Case e.TxPacket.PacketId
-      Case &H7 : failEvent = New CommandFailureEventArgs(e.ErrorCode)
-      Case &H3 : failEvent = New CommandFailureEventArgs(e.ErrorCode)                                ' Failed to send the Target select packet
-      Case &HFE : failEvent = New CommandFailureEventArgs(e.ErrorCode)                      ' Failed to send a Message packet
+      Case SelectTargetTxPacket.Id : failEvent = New CommandFailureEventArgs(e.ErrorCode)   ' Failed to send the Target select packet
+      Case MessageSetTxPacket.Id : failEvent = New CommandFailureEventArgs(e.ErrorCode)     ' Failed to send the Message set packet
+      Case MessageTxPacket.Id : failEvent = New CommandFailureEventArgs(e.ErrorCode)        ' Failed to send a Message packet
     End Select
     If failEvent IsNot Nothing Then HandleUploadFailed(failEvent)
   End Sub
