@@ -181,7 +181,7 @@ Public Class OutgoingPacketQueue
   Private Sub HandlePacketReceived(ByVal sender As Object, ByVal e As PacketReceivedEventArgs)
     Try
       Select Case e.RxPacket.PacketId
-        Case &HEE : HandleErrorPacketReceived(New ErrorRxPacket(e.RxPacket))
+        Case ErrorRxPacket.Id : HandleErrorPacketReceived(New ErrorRxPacket(e.RxPacket))
         Case AcknowledgementRxPacket.Id : HandleAckPacketReceived(New AcknowledgementRxPacket(e.RxPacket))
         Case Else
           ' Not an ACK/ERR packet, just log for verbose
@@ -257,7 +257,7 @@ Public Class OutgoingPacketQueue
           ' written.
           SendTopPacket()
         Else
-          Trace.TraceError("Final timeout expired for packet {0}", m_Queue.Peek.ToString.ToString)
+          Trace.TraceError("Final timeout expired for packet {0}", m_Queue.Peek.ToString)
           m_RetryCount = 0
           txPacket = RemoveTopPacket()
           ' Sent under the lock, as the other handlers do, so a packet enqueued meanwhile is not
@@ -286,10 +286,10 @@ Public Class OutgoingPacketQueue
             ' ACK and error packets sent through this queue expect no ACK back, so they are
             ' complete once written and the next packet goes out at once. All other packets start
             ' the retry timer instead.
-            Case AcknowledgementRxPacket.Id
+            Case AcknowledgementTxPacket.Id
               txPacket = RemoveTopPacket()
               SendTopPacket()
-            Case &HEE
+            Case ErrorTxPacket.Id
               txPacket = RemoveTopPacket()
               SendTopPacket()
             Case Else : ResetTimer()

@@ -39,7 +39,7 @@ Namespace Packets
             For i As Integer = 0 To StartDelimiterLength - 1
                 ' Each byte is widened and compared with 0xFF. All three delimiter bytes must
                 ' match.
-                If (rawBytes(i) <> &HFFUS) Then
+                If (rawBytes(i) <> StartDelimiterValue) Then
                     Throw New PacketNotWellFormedException("Start delimiter not found")
                 End If
             Next
@@ -53,7 +53,7 @@ Namespace Packets
 
             ' Extract crc from within the byte array. The CRC is the last two
             '   bytes in the array
-            Dim extractedCrc As UInt16 = CType(BitConverter.ToUInt16(rawBytes, packetLength - 2), UInt16)
+            Dim extractedCrc As UInt16 = BitConverter.ToUInt16(rawBytes, packetLength - 2)
 
             ' Perform the check
             Dim verificationCrc As UInt16 = ComputeCrc(rawBytes)

@@ -83,7 +83,7 @@ Namespace Packets
 
             ' Add the 3 0xFF bytes to the packet
             For i As Integer = 0 To StartDelimiterLength - 1
-                packetBuffer(i) = &HFFUS
+                packetBuffer(i) = StartDelimiterValue
             Next
 
             ' Add the packet length
