@@ -13,7 +13,7 @@ Public Class SerialConnectionResourceMonitor
 
         ' The timer starts stopped (due time and period of -1). Only the Enabled setter starts it.
         m_Timer = New System.Threading.Timer( _
-            New Threading.TimerCallback(AddressOf HandleTimerElapsed), Nothing, -1, -1)
+            New Threading.TimerCallback(AddressOf HandleTimerElapsed), Nothing, Threading.Timeout.Infinite, Threading.Timeout.Infinite)
 
     End Sub
 
@@ -34,7 +34,7 @@ Public Class SerialConnectionResourceMonitor
                 If (m_Monitoring = True) Then
                     m_Timer.Change(PollTime, PollTime)
                 Else
-                    m_Timer.Change(-1, -1)
+                    m_Timer.Change(Threading.Timeout.Infinite, Threading.Timeout.Infinite)
                 End If
 
             End If

@@ -52,18 +52,18 @@ Public Class TargetInfoRxPacket
         Dim r As BinaryReader = Me.PayloadReader
 
         ' Read the complete ID
-        r.BaseStream.Position = 0
-        Dim targetId As New ConnectionTarget.TargetId(r.ReadBytes(4))
+        r.BaseStream.Position = IdIndex
+        Dim targetId As New ConnectionTarget.TargetId(r.ReadBytes(ConnectionTarget.TargetId.ValidLength))
 
         ' Lead the name
-        r.BaseStream.Position = 4
+        r.BaseStream.Position = NameIndex
         Dim name As String = Text.Encoding.ASCII.GetString(r.ReadBytes(SetLoadedIndex - NameIndex))
         ' Null padding becomes spaces rather than being trimmed, so short names come back with
         ' trailing spaces.
         name = name.Replace(Chr(0), " "c)
 
         ' Read the date setting bool
-        r.BaseStream.Position = 25
+        r.BaseStream.Position = SetLoadedIndex
         Dim setDate As DateTime = Nothing
         ' Any nonzero byte counts as true. When it is zero, the set name and date bytes are
         ' ignored.
@@ -73,26 +73,26 @@ Public Class TargetInfoRxPacket
         Dim setName As String = String.Empty
 
         If hasDate Then
-            r.BaseStream.Position = 26
+            r.BaseStream.Position = SetNameIndex
             setName = Text.Encoding.ASCII.GetString(r.ReadBytes(21))
             setName = setName.Replace(Chr(0), " "c)
         End If
 
         If hasDate Then
             ' Read the target's datetime
-            r.BaseStream.Position = 47
+            r.BaseStream.Position = SetDateIndex
             ' The date is an 8-byte unsigned Unix time, read in the machine's byte order.
             Dim unixDate As ULong = BitConverter.ToUInt64(r.ReadBytes(8), 0)
             setDate = BinarySerialization.UnixTimeToDateTime(unixDate)
         End If
 
         ' Lead the control head's version int
-        r.BaseStream.Position = 55
+        r.BaseStream.Position = ControlHeadVersionIndex
         Dim controlHeadVersion As String = Text.Encoding.ASCII.GetString(r.ReadBytes(11))
         controlHeadVersion = controlHeadVersion.Replace(Chr(0), " "c)
 
         ' Lead the sign version int
-        r.BaseStream.Position = 66
+        r.BaseStream.Position = SignVersionIndex
         Dim signVersion As String = Text.Encoding.ASCII.GetString(r.ReadBytes(11))
         signVersion = signVersion.Replace(Chr(0), " "c)
 

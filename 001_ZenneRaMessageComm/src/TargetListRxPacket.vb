@@ -13,7 +13,7 @@ Public Class TargetListRxPacket
 
         ' The payload is a run of 4-byte target ids. An empty payload passes and yields an empty
         ' list.
-        If PayloadReader.BaseStream.Length Mod 4 <> 0 Then
+        If PayloadReader.BaseStream.Length Mod ConnectionTarget.TargetId.ValidLength <> 0 Then
             Throw New PacketParameterInvalidException( _
                       String.Format("TargetListRxPacket: invalid payload length " & _
                       "of {0}", PayloadReader.BaseStream.Length))
@@ -42,7 +42,7 @@ Public Class TargetListRxPacket
         ' Because the length is a multiple of 4, every read gets a whole id. For example, 12 bytes
         ' gives 3 ids.
         While r.BaseStream.Position < r.BaseStream.Length
-            idList.Add(New ConnectionTarget.TargetId(r.ReadBytes(4)))
+            idList.Add(New ConnectionTarget.TargetId(r.ReadBytes(ConnectionTarget.TargetId.ValidLength)))
         End While
 
         Return idList
