@@ -62,23 +62,23 @@ Public Class TargetInfoRxPacket
         ' trailing spaces.
         name = name.Replace(Chr(0), " "c)
 
-        ' Read the date setting bool
+        ' Read the set loaded bool
         r.BaseStream.Position = SetLoadedIndex
         Dim setDate As DateTime = Nothing
         ' Any nonzero byte counts as true. When it is zero, the set name and date bytes are
         ' ignored.
-        Dim hasDate As Boolean = (r.ReadByte() > 0)
+        Dim isSetLoaded As Boolean = (r.ReadByte() > 0)
 
         ' See if we have a set
         Dim setName As String = String.Empty
 
-        If hasDate Then
+        If isSetLoaded Then
             r.BaseStream.Position = SetNameIndex
             setName = Text.Encoding.ASCII.GetString(r.ReadBytes(21))
             setName = setName.Replace(Chr(0), " "c)
         End If
 
-        If hasDate Then
+        If isSetLoaded Then
             ' Read the target's datetime
             r.BaseStream.Position = SetDateIndex
             ' The date is an 8-byte unsigned Unix time, read in the machine's byte order.
@@ -97,7 +97,7 @@ Public Class TargetInfoRxPacket
         signVersion = signVersion.Replace(Chr(0), " "c)
 
         ' Without a loaded set, the constructor that takes no set name or date is used.
-        If hasDate Then
+        If isSetLoaded Then
             Return New ConnectionTarget(targetId, name, setName, _
                                         setDate, controlHeadVersion, signVersion)
         Else
