@@ -34,11 +34,11 @@ Partial Public Class InScroller
         Gfx.DrawImage(SourceImage, m_LeftRect, m_LeftRect, GraphicsUnit.Pixel)
 
         ' Stays True while a gap remains between the two rectangles, then resets for replay.
-        Dim l_ScrollComplete As Boolean = m_LeftRect.Right < m_RightRect.Left
-        If l_ScrollComplete = False Then
+        Dim l_ScrollDataRemains As Boolean = m_LeftRect.Right < m_RightRect.Left
+        If l_ScrollDataRemains = False Then
             Reset()
         End If
-        Return l_ScrollComplete
+        Return l_ScrollDataRemains
     End Function
     ''' <summary>
     ''' Starts with nothing shown: an empty rectangle at each edge.

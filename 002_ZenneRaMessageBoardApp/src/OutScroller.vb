@@ -29,11 +29,11 @@ Partial Public Class OutScroller
         Gfx.DrawImage(SourceImage, m_Rectangle, m_Rectangle, GraphicsUnit.Pixel)
 
         ' Finishes once the left edge reaches 0, then resets for replay.
-        Dim l_ScrollComplete As Boolean = m_Rectangle.Left > 0
-        If l_ScrollComplete = False Then
+        Dim l_ScrollDataRemains As Boolean = m_Rectangle.Left > 0
+        If l_ScrollDataRemains = False Then
             Reset()
         End If
-        Return l_ScrollComplete
+        Return l_ScrollDataRemains
     End Function
     ''' <summary>
     ''' Starts with nothing shown: an empty rectangle at the centre.

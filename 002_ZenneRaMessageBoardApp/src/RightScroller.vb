@@ -32,11 +32,11 @@ Partial Public Class RightScroller
 
         ' Stays True until the source reaches column 0. The reset then lets the transition
         ' replay.
-        Dim l_ScrollComplete As Boolean = m_SourceRect.X > 0
-        If l_ScrollComplete = False Then
+        Dim l_ScrollDataRemains As Boolean = m_SourceRect.X > 0
+        If l_ScrollDataRemains = False Then
             Reset()
         End If
-        Return l_ScrollComplete
+        Return l_ScrollDataRemains
     End Function
 
     ''' <summary>

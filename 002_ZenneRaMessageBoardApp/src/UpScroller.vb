@@ -35,11 +35,11 @@ Partial Public Class UpScroller
 
         ' True means more steps remain. On completion the state is reset so the next call
         ' starts over.
-        Dim l_ScrollComplete As Boolean = m_DestRect.Y > 0
-        If l_ScrollComplete = False Then
+        Dim l_ScrollDataRemains As Boolean = m_DestRect.Y > 0
+        If l_ScrollDataRemains = False Then
             Reset()
         End If
-        Return l_ScrollComplete
+        Return l_ScrollDataRemains
     End Function
 
     ''' <summary>
