@@ -44,11 +44,6 @@ Public Class AdvancedMessageControl
         ' A new message is built each time, and the message passed to the constructor is not
         ' reused.
         Dim Msg As New AdvancedMessage
-        Dim PageStart As Integer
-        Dim PageCount As Integer
-
-        PageStart = 0
-        PageCount = 0
 
         Msg.PageList = m_PageList.CreatePageList()
         Return Msg

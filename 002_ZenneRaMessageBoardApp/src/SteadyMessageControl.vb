@@ -37,14 +37,14 @@ Public Class SteadyMessageControl
         ' When bold is not allowed, the button is forced off and disabled so the user cannot make
         ' the text bold.
         If BoldAllowed Then
-            m_BoldCheck.Checked = CType(Msg.Page, MessagePage).Font.IsBold
+            m_BoldCheck.Checked = Msg.Page.Font.IsBold
         Else
             m_BoldCheck.Checked = False
             m_BoldCheck.Enabled = False
         End If
 
         If MirrorAllowed Then
-            m_MirrorCheck.Checked = CType(Msg.Page, MessagePage).Font.IsMirrored
+            m_MirrorCheck.Checked = Msg.Page.Font.IsMirrored
         Else
             m_MirrorCheck.Checked = False
             m_MirrorCheck.Enabled = False
@@ -61,8 +61,8 @@ Public Class SteadyMessageControl
 
         Msg.Page = New SteadyPage()
 
-        CType(Msg.Page, MessagePage).Font.IsBold = m_BoldCheck.Checked
-        CType(Msg.Page, MessagePage).Font.IsMirrored = m_MirrorCheck.Checked
+        Msg.Page.Font.IsBold = m_BoldCheck.Checked
+        Msg.Page.Font.IsMirrored = m_MirrorCheck.Checked
 
         Msg.Page.Justification = m_Justification.Justification
         Msg.Page.Text = m_TextBox.Text
