@@ -28,9 +28,9 @@ Public Class AdvancedPageControl
 
         ' Override the designer values: at most 16 characters, and a delay of 100 to 5000 ms in
         ' steps of 100. The value is divided by 1000 for display, so 2500 shows as "2.5" seconds.
-        m_TextBox.TextBox.MaxLength = 16
-        m_TimeOn.Minimum = 100
-        m_TimeOn.Maximum = 5000
+        m_TextBox.TextBox.MaxLength = AdvancedPage.NormalTextMaximum
+        m_TimeOn.Minimum = AdvancedPage.TimeOnMinimum
+        m_TimeOn.Maximum = AdvancedPage.TimeOnMaximum
         m_TimeOn.ValueMultiple = 100
         m_TimeOn.DisplayDivisor = 1000UI
 
@@ -84,7 +84,7 @@ Public Class AdvancedPageControl
     End Function
 
     Private Function CheckTextLength() As Boolean
-        Const BoldMax As Integer = 8
+        Const BoldMax As Integer = AdvancedPage.BoldTextMaximum
 
         ' The 8-character limit applies only while bold is checked. Setting an empty string clears
         ' the error icon.

@@ -10,18 +10,18 @@ Public Class AdvancedPageListControl
         ' ArePagesValid first.
         If Not ArePagesValid() Then Return Nothing
 
-        Dim blocks As New AdvancedPageList
+        Dim pages As New AdvancedPageList
         ' Every control in the panel must be an AdvancedPageControl, or DirectCast throws; pages
         ' come out in panel order.
         For Each control In Me.m_ListPanel.Controls
-            blocks.Add(DirectCast(control, AdvancedPageControl).CreatePage)
+            pages.Add(DirectCast(control, AdvancedPageControl).CreatePage)
         Next
-        Return blocks
+        Return pages
     End Function
 
     Public Sub AddPageControl(ByRef Page As AdvancedPageControl)
         ' A message holds at most 30 pages; at the cap the page is dropped after an error box.
-        If Me.ListCount >= 30 Then
+        If Me.ListCount >= AdvancedPageList.MaxPageCount Then
             MessageBox.Show(Me, "Unable to add a new page because the maximum number of pages have been reached for this message.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
@@ -29,7 +29,7 @@ Public Class AdvancedPageListControl
         ListAppend(Page)
     End Sub
     Public Sub InsertPageControl(ByRef Page As AdvancedPageControl, ByRef InsertTarget As AdvancedPageControl)
-        If Me.ListCount >= 30 Then
+        If Me.ListCount >= AdvancedPageList.MaxPageCount Then
             MessageBox.Show(Me, "Unable to add a new page because the maximum number of pages have been reached for this message.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If

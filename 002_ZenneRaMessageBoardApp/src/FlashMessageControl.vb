@@ -16,11 +16,11 @@ Public Class FlashMessageControl
 
         ' These ranges repeat the designer's 20 to 300 flashes and 1 to 100 percent.
         m_FlashRate.Value = Msg.FlashRate
-        m_FlashRate.Minimum = 20
-        m_FlashRate.Maximum = 300
+        m_FlashRate.Minimum = FlashMessage.FlashRateMinimum
+        m_FlashRate.Maximum = FlashMessage.FlashRateMaximum
         m_TimeOn.Value = Msg.TimeOnPercent
-        m_TimeOn.Minimum = 1
-        m_TimeOn.Maximum = 100
+        m_TimeOn.Minimum = FlashMessage.TimeOnMinimum
+        m_TimeOn.Maximum = FlashMessage.TimeOnMaximum
 
         ' Pages past the 30-page cap are refused with an error box.
         For Each page As FlashPage In Msg.PageList

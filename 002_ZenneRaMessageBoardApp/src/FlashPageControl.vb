@@ -27,7 +27,7 @@ Public Class FlashPageControl
         ' This call is required by the designer.
         InitializeComponent()
 
-        m_TextBox.TextBox.MaxLength = 16
+        m_TextBox.TextBox.MaxLength = FlashPage.NormalTextMaximum
 
         m_ListControl = ListControl
 
@@ -84,8 +84,8 @@ Public Class FlashPageControl
     ''' bold characters fail, while nine plain ones pass. A valid state clears any earlier error.
     ''' </summary>
     Private Function CheckTextLength() As Boolean
-        If m_BoldCheck.Checked AndAlso m_TextBox.Text.Length > 8 Then
-            m_TextErrorProvider.SetError(m_TextBox, String.Format("Too many characters (bold text is limited to {0})", 8))
+        If m_BoldCheck.Checked AndAlso m_TextBox.Text.Length > FlashPage.BoldTextMaximum Then
+            m_TextErrorProvider.SetError(m_TextBox, String.Format("Too many characters (bold text is limited to {0})", FlashPage.BoldTextMaximum))
             Return False
         Else
             m_TextErrorProvider.SetError(m_TextBox, String.Empty)

@@ -27,7 +27,7 @@ Public Class FlashPageListControl
     Public Sub AddPageControl(ByRef Page As FlashPageControl)
         ' Pages are capped at 30. Past the cap the user is told, and the page is discarded rather
         ' than an error thrown.
-        If ListCount >= 30 Then
+        If ListCount >= FlashPageList.MaxPageCount Then
             MessageBox.Show(Me, "Unable to add a new page because the maximum number of pages have been reached for this message.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Else
             ListAppend(Page)
@@ -35,7 +35,7 @@ Public Class FlashPageListControl
     End Sub
 
     Public Sub InsertPageControl(ByRef Page As FlashPageControl, ByRef InsertTarget As FlashPageControl)
-        If ListCount >= 30 Then
+        If ListCount >= FlashPageList.MaxPageCount Then
             MessageBox.Show(Me, "Unable to add a new page because the maximum number of pages have been reached for this message.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Else
             Dim InsertAt As Integer = FindIndexOf(InsertTarget)

@@ -36,8 +36,8 @@ Public Partial Class MessageSetTab
         m_FleetPassword = fleetPass
 
         ' Add any initialization after the InitializeComponent() call.
-        m_NameBox.MaxLength = 20
-        m_PasswordBox.MaxLength = 20
+        m_NameBox.MaxLength = Messages.MessageSet.MaxNameLength
+        m_PasswordBox.MaxLength = Messages.MessageSet.MaxPasswordLength
         Me.m_MessageSet = msgSet
         Me.m_EncryptionMethod = encryptionMethod
         Me.m_Serializer = New Security.Serializer(Me.m_EncryptionMethod)
@@ -292,8 +292,8 @@ Public Partial Class MessageSetTab
     End Sub
 
     Private Sub HandleNewButtonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles m_NewButton.Click
-        ' Count > 511 refuses a new message once the set holds 512.
-        If (Me.m_MessageSet.Count > 511) Then
+        ' Count > MaxMessageNumber refuses a new message once the set holds 512.
+        If (Me.m_MessageSet.Count > Messages.MessageSet.MaxMessageNumber) Then
             MessageBox.Show(Me, "This file already contains the maximum number of messages.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return
         End If
@@ -375,7 +375,7 @@ Public Partial Class MessageSetTab
     Private Sub HandlePasswordKeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles m_PasswordBox.KeyPress
         ' Only digits, "." and backspace are accepted. Every other key is swallowed and leaves the
         ' dirty flag unchanged.
-        If (e.KeyChar = ChrW(8) Or e.KeyChar = ".") Then
+        If (e.KeyChar = ControlChars.Back Or e.KeyChar = ".") Then
             ' backspace
             Me.IsDirty = True
         Else

@@ -19,7 +19,7 @@ Public Class ScrollMessageControl
         InitializeComponent()
 
         ' Raises the inner text box's designer limit of 16 characters for scroll text.
-        m_TextBox.TextBox.MaxLength = 600 'Scroll messages can hold more characters
+        m_TextBox.TextBox.MaxLength = ScrollPage.TextMaximum 'Scroll messages can hold more characters
         m_TextBox.Text = Msg.Page.Text
 
         If LowercaseTextAllowed Then

@@ -22,7 +22,7 @@ Public Class SteadyMessageControl
         InitializeComponent()
 
         'Perform message component initialization
-        m_TextBox.TextBox.MaxLength = 16
+        m_TextBox.TextBox.MaxLength = SteadyPage.NormalTextMaximum
 
         m_Justification.Justification = Msg.Page.Justification
         ' This is set before the TextChanged handler is attached. A loaded bold message over 8
@@ -77,8 +77,8 @@ Public Class SteadyMessageControl
     Private Function CheckTextLength() As Boolean
         ' Bold text is limited to 8 characters, half the 16 the text box accepts. An empty error
         ' string clears the indicator.
-        If m_BoldCheck.Checked AndAlso m_TextBox.Text.Length > 8 Then
-            m_TextErrorProvider.SetError(m_TextBox, String.Format("Too many characters (bold text is limited to {0})", 8))
+        If m_BoldCheck.Checked AndAlso m_TextBox.Text.Length > SteadyPage.BoldTextMaximum Then
+            m_TextErrorProvider.SetError(m_TextBox, String.Format("Too many characters (bold text is limited to {0})", SteadyPage.BoldTextMaximum))
             Return False
         End If
 
