@@ -36,7 +36,7 @@ Public Class MessageEditForm
 
         ' Only the create path raises the name limit from the designer's 16 to 20 characters.
         ' Editing an existing message keeps 16.
-        m_Name.MaxLength = 20
+        m_Name.MaxLength = Message.MaxNameLength
         m_MessageList = MsgList
         m_EditedMessage = Nothing
         Me.Text = String.Format("Creating {0} Message", MsgType.ToString)
@@ -122,7 +122,7 @@ Public Class MessageEditForm
         editor.TabIndex = 5
         editor.Location = New Point(12, 115)
         editor.Size = New Size(565, 51)
-        editor.Anchor = CType((AnchorStyles.Top Or AnchorStyles.Left) Or AnchorStyles.Right, AnchorStyles)
+        editor.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
         Me.Controls.Add(editor)
 
         ' m_ActiveEditor is set only by the four InitFor routines. CreateMessage and IsInputValid
@@ -141,7 +141,7 @@ Public Class MessageEditForm
         editor.TabIndex = 5
         editor.Location = New Point(12, 115)
         editor.Size = New Size(565, 51)
-        editor.Anchor = CType((AnchorStyles.Top Or AnchorStyles.Left) Or AnchorStyles.Right, AnchorStyles)
+        editor.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
         Me.Controls.Add(editor)
 
         ' Only the width changes here. The editor is anchored left and right, so it widens with
@@ -164,7 +164,7 @@ Public Class MessageEditForm
         editor.Size = New Size(565, 50)
         ' Anchoring top and bottom as well lets this editor stretch down when the form is resized
         ' to 640 high below.
-        editor.Anchor = CType(((AnchorStyles.Top Or AnchorStyles.Bottom) Or AnchorStyles.Left) Or AnchorStyles.Right, AnchorStyles)
+        editor.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
         Me.Controls.Add(editor)
 
         Me.Size = New Size(950, 640)
@@ -183,7 +183,7 @@ Public Class MessageEditForm
         editor.TabIndex = 5
         editor.Location = New Point(12, 115)
         editor.Size = New Size(565, 50)
-        editor.Anchor = CType(((AnchorStyles.Top Or AnchorStyles.Bottom) Or AnchorStyles.Left) Or AnchorStyles.Right, AnchorStyles)
+        editor.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
         Me.Controls.Add(editor)
 
         Me.Size = New Size(950, 600)
@@ -306,7 +306,7 @@ Public Class MessageEditForm
         Me.CheckDateRestrictionValid()
     End Sub
 
-    Private Sub HandleBackButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles m_CancelButton.Click
+    Private Sub HandleCancelButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles m_CancelButton.Click
         ' Discard inputs and close the dialog
         Me.DialogResult = Windows.Forms.DialogResult.Cancel
         Me.Close()

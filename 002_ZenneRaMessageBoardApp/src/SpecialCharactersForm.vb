@@ -25,70 +25,70 @@ Public Class SpecialCharactersForm
     Private Sub AddHtmlCodes()
         ' Add the non-standard ASCII characters http://www.w3schools.com/html/html_urlencode.asp
         Dim i As Integer = 128
-        UpdateButtons(i)
+        AddButton(i)
         i = 131
-        UpdateButtons(i)
+        AddButton(i)
         i = 134
-        UpdateButtons(i)
+        AddButton(i)
         i = 135
-        UpdateButtons(i)
+        AddButton(i)
         i = 138
-        UpdateButtons(i)
+        AddButton(i)
         i = 139
-        UpdateButtons(i)
+        AddButton(i)
         i = 140
-        UpdateButtons(i)
+        AddButton(i)
         i = 155
-        UpdateButtons(i)
+        AddButton(i)
         i = 159
-        UpdateButtons(i)
+        AddButton(i)
         i = 161
-        UpdateButtons(i)
+        AddButton(i)
         i = 162
-        UpdateButtons(i)
+        AddButton(i)
         i = 163
-        UpdateButtons(i)
+        AddButton(i)
         i = 165
-        UpdateButtons(i)
+        AddButton(i)
         i = 166
-        UpdateButtons(i)
+        AddButton(i)
         i = 167
-        UpdateButtons(i)
+        AddButton(i)
         i = 171
-        UpdateButtons(i)
+        AddButton(i)
         i = 175
-        UpdateButtons(i)
+        AddButton(i)
         i = 176
-        UpdateButtons(i)
+        AddButton(i)
         i = 177
-        UpdateButtons(i)
+        AddButton(i)
         i = 181
-        UpdateButtons(i)
+        AddButton(i)
         i = 182
-        UpdateButtons(i)
+        AddButton(i)
         i = 187
-        UpdateButtons(i)
+        AddButton(i)
         i = 188
-        UpdateButtons(i)
+        AddButton(i)
         i = 189
-        UpdateButtons(i)
+        AddButton(i)
 
         ' Both bounds are inclusive, adding 31 buttons.
         For i = 191 To 221
-            UpdateButtons(i)
+            AddButton(i)
         Next
 
         i = 222
-        UpdateButtons(i)
+        AddButton(i)
         i = 247
-        UpdateButtons(i)
+        AddButton(i)
     End Sub
 
     ''' <summary>
     ''' ButtonSize and ButtonFont must be set before any button is added. Otherwise buttons get a
     ''' zero size and no explicit font.
     ''' </summary>
-    Private Sub UpdateButtons(ByVal i As Integer)
+    Private Sub AddButton(ByVal i As Integer)
         ' Add a new button to the list
         NewButton = New Button
         NewButton.AutoSize = False
@@ -110,18 +110,18 @@ Public Class SpecialCharactersForm
     Private Sub AddMathCodes()
         ' Add the math ASCII characters http://www.w3schools.com/html/html_symbols.asp
         Dim i As Integer = 931
-        UpdateMathButtons(i)
+        AddMathButton(i)
         i = 937
-        UpdateMathButtons(i)
+        AddMathButton(i)
         i = 936
-        UpdateMathButtons(i)
+        AddMathButton(i)
         i = 960
-        UpdateMathButtons(i)
+        AddMathButton(i)
         i = 8482
-        UpdateMathButtons(i)
+        AddMathButton(i)
     End Sub
 
-    Private Sub UpdateMathButtons(ByVal i As Integer)
+    Private Sub AddMathButton(ByVal i As Integer)
         ' Add a new button to the list
         NewButton = New Button
         NewButton.AutoSize = False

@@ -213,7 +213,7 @@ Public Class TextTrackbar
         m_TrackBar.Value = Val
     End Sub
 
-    Private Sub HandleFlashRateTextFocusLost(ByVal sender As Object, ByVal e As EventArgs) Handles m_TextBox.LostFocus
+    Private Sub HandleTextFocusLost(ByVal sender As Object, ByVal e As EventArgs) Handles m_TextBox.LostFocus
         CheckText()
     End Sub
 
