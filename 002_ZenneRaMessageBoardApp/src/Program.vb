@@ -6,7 +6,6 @@ Imports System.Windows.Forms
 Imports ZenneRa.Messages
 Imports ZenneRa.Security
 Imports ZenneRa.Messages.MessagePage
-Imports ZenneRa.MessageBoardApp.MessagePageControl
 
 ''' <summary>
 ''' Startup: sets up directories and default message sets, logging, UI settings and the fleet
@@ -183,13 +182,12 @@ Module Program
             l_DefaultMirror = False
         End Try
         Try
-            ' Parsing ignores case. A missing or unknown name falls back to the enum's zero
-            ' value.
+            ' Parsing ignores case. A missing or unknown name falls back to Left.
             l_DefaultJustification = [Enum].Parse(l_DefaultJustification.GetType(), _
                                                   ConfigurationManager.AppSettings("DefaultJustification"), True)
         Catch ex As Exception
             Trace.WriteLine(ex.ToString())
-            l_DefaultJustification = 0
+            l_DefaultJustification = JustificationEnum.Left
         End Try
 
         ' Set on the control types, so the settings are in place before the main form creates
