@@ -190,28 +190,28 @@ Public Class AdvancedMessagePreview
     ''' </summary>
     Private Function CreateScroller(ByVal l_Page As AdvancedPage, _
                                     ByVal l_Background As Bitmap, _
-                                    ByVal l_PreviewText As PreviewImageCreator) As Scroller
+                                    ByVal l_PreviewCreator As PreviewImageCreator) As Scroller
         Dim l_Result As Scroller
-        Dim l_Text As Bitmap = l_PreviewText.Image
+        Dim l_Text As Bitmap = l_PreviewCreator.Image
 
         Select Case l_Page.ScrollOnDirection
             Case AdvancedPage.DirectionEnum.Down
-                l_Result = New DownScroller(l_Background, l_Text, CInt(l_PreviewText.VerticalResizeRatio))
+                l_Result = New DownScroller(l_Background, l_Text, CInt(l_PreviewCreator.VerticalResizeRatio))
             Case AdvancedPage.DirectionEnum.InScroll
-                l_Result = New InScroller(l_Background, l_Text, CInt(l_PreviewText.HorizontalResizeRatio))
+                l_Result = New InScroller(l_Background, l_Text, CInt(l_PreviewCreator.HorizontalResizeRatio))
             Case AdvancedPage.DirectionEnum.None
                 l_Result = New InstantScroller(l_Background, l_Text)
             Case AdvancedPage.DirectionEnum.OutScroll
-                l_Result = New OutScroller(l_Background, l_Text, CInt(l_PreviewText.HorizontalResizeRatio))
+                l_Result = New OutScroller(l_Background, l_Text, CInt(l_PreviewCreator.HorizontalResizeRatio))
             Case AdvancedPage.DirectionEnum.Right
-                l_Result = New RightScroller(l_Background, l_Text, CInt(l_PreviewText.HorizontalResizeRatio))
+                l_Result = New RightScroller(l_Background, l_Text, CInt(l_PreviewCreator.HorizontalResizeRatio))
             Case AdvancedPage.DirectionEnum.Up
-                l_Result = New UpScroller(l_Background, l_Text, CInt(l_PreviewText.VerticalResizeRatio))
+                l_Result = New UpScroller(l_Background, l_Text, CInt(l_PreviewCreator.VerticalResizeRatio))
             Case AdvancedPage.DirectionEnum.Left
-                l_Result = New LeftScroller(l_Background, l_Text, CInt(l_PreviewText.HorizontalResizeRatio))
+                l_Result = New LeftScroller(l_Background, l_Text, CInt(l_PreviewCreator.HorizontalResizeRatio))
             ' Unknown directions scroll as Left.
             Case Else
-                l_Result = New LeftScroller(l_Background, l_Text, CInt(l_PreviewText.HorizontalResizeRatio))
+                l_Result = New LeftScroller(l_Background, l_Text, CInt(l_PreviewCreator.HorizontalResizeRatio))
         End Select
 
         Return l_Result

@@ -21,13 +21,13 @@ Public Class FlashMessagePreview
     Private m_OffBackColor As Color
 
     Public Sub New(ByVal l_Message As FlashMessage, _
-                   ByVal l_PreviewText As PreviewImageCreator)
+                   ByVal l_PreviewCreator As PreviewImageCreator)
         MyBase.New()
-        If l_Message Is Nothing Or l_PreviewText Is Nothing Then
+        If l_Message Is Nothing Or l_PreviewCreator Is Nothing Then
             Throw New ArgumentNullException
         End If
         m_Message = DirectCast(l_Message.DeepClone, FlashMessage)
-        m_OffBackColor = l_PreviewText.BackColor
+        m_OffBackColor = l_PreviewCreator.BackColor
 
         ' FlashRate is flashes per minute. A rate of 30 gives a 2000 ms period, and TimeOnPercent
         ' 25 then gives 500 ms on and 1500 ms off. A rate of 0 divides to infinity, and CInt then
@@ -37,16 +37,16 @@ Public Class FlashMessagePreview
         ' The off time is the remainder, so on plus off always equals the period despite rounding.
         m_MsOffTime = l_PeriodInMs - m_MsOnTime
 
-        l_PreviewText.Reset()
-        Dim l_BlankImage As Bitmap = l_PreviewText.Image()
+        l_PreviewCreator.Reset()
+        Dim l_BlankImage As Bitmap = l_PreviewCreator.Image()
         Image = l_BlankImage
         For Each l_Page As FlashPage In l_Message.PageList
-            l_PreviewText.Reset()
-            l_PreviewText.DrawText(l_Page.Text, l_Page.Justification, l_Page.Font)
+            l_PreviewCreator.Reset()
+            l_PreviewCreator.DrawText(l_Page.Text, l_Page.Justification, l_Page.Font)
 
             ' Every page appears at once over the shared blank image, since flashing has no
             ' scroll-in.
-            m_ScrollerList.Add(New InstantScroller(l_BlankImage, l_PreviewText.Image))
+            m_ScrollerList.Add(New InstantScroller(l_BlankImage, l_PreviewCreator.Image))
         Next
 
         m_Timer = New Timer
